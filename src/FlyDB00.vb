@@ -16,11 +16,11 @@ Module FlyDB00
         FLYF00.Fly_Clear(BA_FLY)
         FLYF00.Fly_Clear(BB_FLY)
 
-        If Len(Trim(DA.OGATA_IPNO)) > 0 Then
+        If Len(Trim(DA.VALMEDEX_IPNO)) > 0 Then
             Try
 
-                BA_FLY.IPNO = DA.OGATA_IPNO
-                BA_FLY.日付文字 = IIf(Len(Trim(DA.OGATA_DAYTIME)) > 0, Trim(DA.OGATA_DAYTIME), " ")
+                BA_FLY.IPNO = DA.VALMEDEX_IPNO
+                BA_FLY.日付文字 = IIf(Len(Trim(DA.VALMEDEX_DAYTIME)) > 0, Trim(DA.VALMEDEX_DAYTIME), " ")
                 BA_FLY.更新日付 = Format(Now, "yyyyMMddHHmmss").ToString
 
                 BB_FLY = BA_FLY
@@ -52,14 +52,14 @@ Module FlyDB00
         ER_String = ""
         Try
             FLYF00.Fly_Clear(FLYW)
-            FLYW.IPNO = DA.OGATA_IPNO
+            FLYW.IPNO = DA.VALMEDEX_IPNO
 
             If Fly_TGet(FLYW) = 0 Then
                 Myopen = FreeFile()
 
                 FPATH = UCase(G_PATH & "\FLY\DB") & "\" & TxtRDName
                 FileOpen(1, FPATH, OpenMode.Random, , , Len(FLYW))
-                FLYW.日付文字 = IIf(Len(Trim(DA.OGATA_DAYTIME)) > 0, Trim(DA.OGATA_DAYTIME), " ")
+                FLYW.日付文字 = IIf(Len(Trim(DA.VALMEDEX_DAYTIME)) > 0, Trim(DA.VALMEDEX_DAYTIME), " ")
                 RecV = LOF(Myopen) \ Len(FLYW) + 1
                 FilePut(Myopen, FLYW, RecV)
                 FileClose(Myopen)
@@ -114,10 +114,10 @@ Module FlyDB00
         Select Case Sno
             Case 0
                 FilePath = "TOMERU.BAT"
-                MBat = DA.OGATA_BLOCK
+                MBat = DA.VALMEDEX_BLOCK
             Case 1
                 FilePath = "DELETE.BAT"
-                MBat = DA.OGATA_DELETE
+                MBat = DA.VALMEDEX_DELETE
         End Select
 
         logDP = UCase(G_PATH & LOGDirectry) & "\" & FilePath
@@ -149,13 +149,13 @@ Module FlyDB00
         Select Case Sno
             Case 0
                 FilePath = "TOMERU.BAT"
-                GNO = DA.OGATA_BLOCK
+                GNO = DA.VALMEDEX_BLOCK
                 BLCK_PS = "BLOCK "
                 BALU.処理 = "BLOCK"
                 ER_String = "BLOCK 処理"
             Case 1
                 FilePath = "DELETE.BAT"
-                GNO = DA.OGATA_DELETE
+                GNO = DA.VALMEDEX_DELETE
                 BLCK_PS = "PASS "
                 BALU.処理 = "PASS"
                 ER_String = "PASS 処理"
@@ -185,15 +185,15 @@ Module FlyDB00
 
 
         If RET = 0 Then
-            gsbLogOutput("", "処理 " & BLCK_PS, "IP " & Trim(DA.OGATA_IPNO), " Date " & DA.OGATA_DAYTIME, "LOGリスト", 1)
+            gsbLogOutput("", "処理 " & BLCK_PS, "IP " & Trim(DA.VALMEDEX_IPNO), " Date " & DA.VALMEDEX_DAYTIME, "LOGリスト", 1)
         End If
 
 
         ' BATの実行が終了したら処理
         ' 副処理
         If RET = 0 Then
-            BALU.IPNO = DA.OGATA_IPNO
-            BALU.日付文字 = DA.OGATA_DAYTIME
+            BALU.IPNO = DA.VALMEDEX_IPNO
+            BALU.日付文字 = DA.VALMEDEX_DAYTIME
 
             BALU.更新日付 = Format(Now, "yyyyMMddHHmmss").ToString
             RET = FlyDB01.FLYT_GPINS(BALU)

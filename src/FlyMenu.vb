@@ -92,7 +92,7 @@ Public Class FlyMenu
         Button_VB(False)
         FolderName = UCase(G_PATH + "\FLY\MYLOG")
         Dim allFilePath() As String = System.IO.Directory.GetFiles(FolderName _
-        , "*.LOG" _
+        , "*.Log" _
         , System.IO.SearchOption.AllDirectories)
         gsbLogOutput("処理", "[ログ確認]フォルダ ", Trim(FolderName), " Date " + Format(Now, "yyyyMMddHHmmss").ToString, "処理リスト", 1)
 
@@ -247,9 +247,9 @@ Public Class FlyMenu
 
                     WA_S.登録番号 = 1
                     ' WAIT_Ginput returning nonzero means record 1 does not exist yet, so it is
-                    ' inserted instead of updated.
+                    ' inserted, with the first run's 1 hour, instead of updated.
                     If states <> 0 Then
-                        WA_S.WAITHUN = WB_S.WAITHUN
+                        WA_S.WAITHUN = 1
                         WA_S.ONOFF = 0
                         states = FlyDB01.WAIT_GINS(WA_S)
                     Else

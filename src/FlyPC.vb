@@ -306,7 +306,7 @@ Public Class FlyPC
             GINI_S = DA                                             ' ERRでないならコピー
         End If
         gsbLogOutput("処理", "INI保守 [終了]", "ボタンが押されました。", " Date " & Format(Now(), "yyyyMMddHHmmss").ToString, "処理リスト", 1)
-        Me.Dispose()
+        Me.Close()
     End Sub
 
 

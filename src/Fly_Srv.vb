@@ -13,12 +13,12 @@ Module Fly_Srv
     Public Const INI_FNAME As String = "FLY.INI"
     Public Const TxtRDName As String = "FLY管理.TXT"
 
-    Public OGATA_GENDODAY As String
-    Public OGATA_KEYNOSTR As String
-    Public OGATA_KEYSTR As String
-    Public OGATA_KEY As Integer
-    Public OGATA_OVER As Integer
-    Public OGATA_END As Integer
+    Public VALMEDEX_GENDODAY As String
+    Public VALMEDEX_KEYNOSTR As String
+    Public VALMEDEX_KEYSTR As String
+    Public VALMEDEX_KEY As Integer
+    Public VALMEDEX_OVER As Integer
+    Public VALMEDEX_END As Integer
     Public GLicenseNO As Integer
     Public GLicenseNOStr As String
     Public GLicense As String
@@ -158,6 +158,15 @@ Module Fly_Srv
         End Try
         Return RET
     End Function
+    Public Sub Kihon_Dir()
+        Dim FPATH As String
+        For Each FPATH In New String() {FLYDirectry, TLOGDirectry, HelpDirectry}
+            FPATH = UCase(G_PATH & FPATH)
+            If Len(Dir(FPATH, FileAttribute.Directory)) = 0 Then
+                MkDir(FPATH)
+            End If
+        Next
+    End Sub
     Public Function InitApplication() As Integer
         Dim VDA As FLYF00.FLY_F
         Dim ER_String As String = ""

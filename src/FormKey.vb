@@ -204,7 +204,7 @@ Public Class FormKey
     Private Sub EndButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles EndButton.Click
         ' Closing the dialog gives the same VALMEDEX_KEY value, 1, as declining the trial.
         VALMEDEX_KEY = 1
-        Me.Dispose()
+        Me.Close()
     End Sub
     Private Sub FormKey_Shown(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Shown
         Me.Cursor = Cursors.Default
@@ -485,7 +485,7 @@ Public Class FormKey
             Else
                 VALMEDEX_KEY = 1
             End If
-            Me.Dispose()
+            Me.Close()
         End If
     End Sub
 
@@ -524,6 +524,6 @@ Public Class FormKey
             End If
 
         End If
-        Me.Dispose()
+        Me.Close()
     End Sub
 End Class

@@ -97,7 +97,7 @@ Module Ini0000
         IniFileHandler.GetPrivateProfileString( _
              sAppName, _
              sKeyName, _
-             vbNullString, _
+             "", _
              stringBuffer, _
              stringBuffer.Capacity, _
              IniFname)

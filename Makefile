@@ -1,0 +1,27 @@
+# Build, test and start of FlySwatter under Mono (see README.md).
+OUT := src/bin/Release/net48
+TESTOUT := tests/bin/Release/net48
+RUNNER := $(HOME)/.nuget/packages/xunit.runner.console/2.9.3/tools/net48
+APP := /FLYSWAT
+TESTDIR := /FLYTEST
+STUBENV = MONO_IOMAP=all LD_PRELOAD=$(1)/stubs/libshell.so PATH=$(1)/stubs:$$PATH
+
+build:
+	dotnet build tests/FlySwatter.Tests.vbproj -c Release
+	mkdir -p $(OUT)/stubs $(OUT)/FLY/HELP
+	gcc -shared -fPIC -O2 -o $(OUT)/libkernel32.so stubs/kernel32/kernel32.c
+	gcc -shared -fPIC -O2 -o $(OUT)/stubs/libshell.so stubs/shell/shell.c -ldl
+	cp stubs/shell/netsh stubs/shell/textview $(OUT)/stubs/
+	cd src/Help && chmcmd manual.hhp && mv ハエたたき.chm ../../$(OUT)/FLY/HELP/
+
+test: build
+	rm -rf $(TESTDIR) && mkdir -p $(TESTDIR)/HOME
+	cp -r $(OUT)/. $(TESTOUT)/. $(RUNNER)/. $(TESTDIR)/
+	cd $(TESTDIR) && HOME=$(TESTDIR)/HOME NETSH_RULES=$(TESTDIR)/netsh.rules $(call STUBENV,$(TESTDIR)) \
+		mono xunit.console.exe FlySwatter.Tests.dll -noshadow -parallel none
+
+run: build
+	mkdir -p $(APP) && cp -r $(OUT)/. $(APP)/
+	cd $(APP) && $(call STUBENV,$(APP)) mono FlySwatter.exe
+
+.PHONY: build test run
