@@ -5,6 +5,9 @@ RUNNER := $(HOME)/.nuget/packages/xunit.runner.console/2.9.3/tools/net48
 APP := /FLYSWAT
 TESTDIR := /FLYTEST
 STUBENV = MONO_IOMAP=all LD_PRELOAD=$(1)/stubs/libshell.so PATH=$(1)/stubs:$$PATH
+# mono under the program's name: Mono names another process by its executable, and PrevInstance
+# looks for one named FlySwatter.
+LAUNCHER = ln -f $$(readlink -f $$(command -v mono)) $(1)/FlySwatter 2>/dev/null || cp $$(readlink -f $$(command -v mono)) $(1)/FlySwatter
 
 build:
 	dotnet build tests/FlySwatter.Tests.vbproj -c Release
@@ -17,11 +20,13 @@ build:
 test: build
 	rm -rf $(TESTDIR) && mkdir -p $(TESTDIR)/HOME
 	cp -r $(OUT)/. $(TESTOUT)/. $(RUNNER)/. $(TESTDIR)/
+	$(call LAUNCHER,$(TESTDIR))
 	cd $(TESTDIR) && HOME=$(TESTDIR)/HOME NETSH_RULES=$(TESTDIR)/netsh.rules $(call STUBENV,$(TESTDIR)) \
 		mono xunit.console.exe FlySwatter.Tests.dll -noshadow -parallel none
 
 run: build
 	mkdir -p $(APP) && cp -r $(OUT)/. $(APP)/
-	cd $(APP) && $(call STUBENV,$(APP)) mono FlySwatter.exe
+	$(call LAUNCHER,$(APP))
+	cd $(APP) && $(call STUBENV,$(APP)) ./FlySwatter FlySwatter.exe
 
 .PHONY: build test run

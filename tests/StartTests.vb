@@ -1,0 +1,68 @@
+' Jobs 1, 2 and 13: one copy only, the first run's set-up, the end.
+Public Class StartTests
+
+    <Fact>
+    Public Sub SecondCopyWarnsAndEnds()
+        Dim first As Process = Program()
+        Try
+            Threading.Thread.Sleep(1000)
+            Dim second As Process = Program()
+            Dim box As String = Nothing
+            Assert.True(Threading.SpinWait.SpinUntil(Function()
+                                                         box = Window("エラー")
+                                                         Return box IsNot Nothing
+                                                     End Function, 20000))
+            Process.Start("xdotool", "key --window " & box & " Return").WaitForExit()
+            Assert.True(second.WaitForExit(10000))
+            Assert.False(first.HasExited)
+        Finally
+            first.Kill()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub FirstStartMakesFoldersDatabaseAndWaitRecordOnce()
+        Run(Sub()
+                Dim menu As FlyMenu = Start()
+                For Each folder As String In {"FLY", "FLY/DB", "FLY/LOG", "FLY/MYLOG", "FLY/HELP"}
+                    Assert.True(Directory.Exists(Path.Combine(Root, folder)), folder)
+                Next
+                Assert.Equal({"BATTIME", "FLYTRN", "FLY明細", "WAITTBL"}, Rows("SELECT tbl_name FROM sqlite_master WHERE type = 'index' ORDER BY tbl_name", "tbl_name"))
+                Dim wait As FLYF00.WAIT_F
+                Assert.Equal(0, FlyDB01.WAIT_Ginput(wait))
+                Assert.Equal(1.0!, wait.WAITHUN)
+                Assert.Equal(0, wait.ONOFF)
+                menu.Close()
+                Start()
+                Assert.Single(Dialogs, Function(d) d.StartsWith("FLYSWAT.mdb がありません。"))
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub EndButtonLogsAndEndsAndOtherClosingIsLoggedAsSuch()
+        Run(Sub()
+                Start().Close()
+                Assert.Contains("[終了]ボタン以外 " & vbTab & "FormClosing 終了。", MyLog("処理"))
+                Dim others As Integer = MyLog("処理").Split({"ボタン以外"}, StringSplitOptions.None).Length
+                Dim menu As FlyMenu = Start()
+                Press(menu.Endbutton)
+                Pump(300)
+                Assert.True(menu.IsDisposed)
+                Assert.Contains("[終　了]　　　 　" & vbTab & "ボタンが押されました。", MyLog("処理"))
+                Assert.Equal(others, MyLog("処理").Split({"ボタン以外"}, StringSplitOptions.None).Length)
+            End Sub)
+    End Sub
+
+    ' The program as the README's start command starts it, from this folder.
+    Private Function Program() As Process
+        Return Process.Start(New ProcessStartInfo(Root & "/FlySwatter", "FlySwatter.exe") With {.WorkingDirectory = Root, .UseShellExecute = False})
+    End Function
+
+    ' The id of a top window with this title, or Nothing.
+    Private Function Window(ByVal title As String) As String
+        Dim tree As Process = Process.Start(New ProcessStartInfo("xwininfo", "-root -tree") With {.UseShellExecute = False, .RedirectStandardOutput = True})
+        Dim line As String = tree.StandardOutput.ReadToEnd().Split({vbLf}, StringSplitOptions.None).FirstOrDefault(Function(l) l.StartsWith("     0x") AndAlso l.Contains("""" & title & """"))
+        tree.WaitForExit()
+        Return If(line Is Nothing, Nothing, line.Trim().Split(" "c)(0))
+    End Function
+End Class
