@@ -1,24 +1,136 @@
-' Jobs 5 to 9: reading the log, blocking, the block list, releasing by hand and in auto mode.
+' Jobs 5 to 9: reading the log, blocking once, the block list, releasing by hand and in auto mode.
 Public Class BlockTests
+
+    Private Const Address As String = "192.168.10.23"
+    Private Const BlockRule As String = "name=192.168.10.23 dir=in action=block remoteip=192.168.10.23"
 
     <Fact>
     Public Sub ReadingTheLogWritesBatchFilesForTheLastFailedLogon()
         Run(Sub()
                 Dim menu As FlyMenu = Start()
-                WriteLog(Text.Encoding.Unicode, "10.0.0.7", "192.168.10.23")
+                WriteLog(Text.Encoding.Unicode, "10.0.0.7", Address)
                 Press(menu.ReadButton)
                 Assert.True(File.Exists(Root & "/FLY/LOG/ERRORLOG"))
-                Assert.Equal(LogDir & "\ERRORLOG", menu.LBLOG.Text)
-                Assert.Equal(Root & "\FLY\LOG\ERRORLOG", menu.LBLOG2.Text)
-                Assert.EndsWith("[クライアント: 192.168.10.23]", menu.LBL_LOG.Text)
-                Assert.Equal("192.168.10.23", menu.LBL_IP.Text)
-                Assert.Equal("netsh advfirewall firewall add rule name=192.168.10.23 dir=in action=block remoteip=192.168.10.23", File.ReadAllText(Root & "/FLY/LOG/TOMERU.BAT").Trim())
-                Assert.Equal("netsh advfirewall firewall delete rule name=192.168.10.23 dir=in", File.ReadAllText(Root & "/FLY/LOG/DELETE.BAT").Trim())
-                Assert.Equal("TOMERU.BAT", menu.ToolStripStatusLabel2.Text)
-                Assert.Equal("DELETE.BAT", menu.ToolStripStatusLabel3.Text)
+                Assert.Equal({LogDir & "\ERRORLOG", Root & "\FLY\LOG\ERRORLOG"}, {menu.LBLOG.Text, menu.LBLOG2.Text})
+                Assert.EndsWith("[クライアント: " & Address & "]", menu.LBL_LOG.Text)
+                Assert.Equal(Address, menu.LBL_IP.Text)
+                Assert.Equal("netsh advfirewall firewall add rule " & BlockRule, File.ReadAllText(Root & "/FLY/LOG/TOMERU.BAT").Trim())
+                Assert.Equal("netsh advfirewall firewall delete rule name=" & Address & " dir=in", File.ReadAllText(Root & "/FLY/LOG/DELETE.BAT").Trim())
+                Assert.Equal({"TOMERU.BAT", "DELETE.BAT"}, {menu.ToolStripStatusLabel2.Text, menu.ToolStripStatusLabel3.Text})
                 Press(menu.ReadButton)
                 Assert.Contains("[ERRORLOG] は未更新。", Dialogs)
                 Assert.Equal("", FirewallRules())
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub ShiftJisLogIsReadAndALogWithoutFailedLogonGivesNoAddress()
+        Run(Sub()
+                Dim menu As FlyMenu = Start()
+                WriteLog(Text.Encoding.GetEncoding("Shift_JIS"), "172.16.0.9")
+                Press(menu.ReadButton)
+                Assert.Equal("172.16.0.9", menu.LBL_IP.Text)
+                WriteLog(Text.Encoding.Unicode)
+                Press(menu.ReadButton)
+                Assert.Equal("", menu.LBL_IP.Text)
+                Assert.Equal("IP情報はありませんでした。", menu.ToolStripStatusLabel3.Text)
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub MissingLogShowsItsMessageAndOpensTheIniDialog()
+        Run(Sub()
+                Dim menu As FlyMenu = Start()
+                Dialogs.Clear()
+                Press(menu.ReadButton)
+                Assert.Contains("ERRORLOG", Dialogs(0))
+                Assert.Equal("INIファイル保守", Dialogs(1))
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub ExecuteBlocksOnceAndTheSameAddressAgainIsRefused()
+        Run(Sub()
+                Dim menu As FlyMenu = Start()
+                WriteLog(Text.Encoding.Unicode, Address)
+                Press(menu.OKButton)
+                Assert.Equal(BlockRule & vbLf, FirewallRules())
+                Assert.Equal({Address & "|BLOCK"}, Rows("SELECT * FROM FLYTRN", "IPNO", "処理"))
+                Assert.Equal({Address & "|1"}, Rows("SELECT * FROM FLY明細", "IPNO", "GCOUNT"))
+                Assert.Contains("処理 BLOCK " & vbTab & "IP " & Address & vbTab, MyLog(""))
+                WriteLog(Text.Encoding.Unicode, Address)
+                Press(menu.OKButton)
+                Assert.Equal("同一IP " & Address, menu.ToolStripStatusLabel3.Text)
+                Assert.Equal(BlockRule & vbLf, FirewallRules())
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub BlockListShowsEachRowNewestFirstWithTheCount()
+        Run(Sub()
+                Dim menu As FlyMenu = Start()
+                For Each row As String() In {New String() {"10.0.0.1", "20261201000000"}, New String() {"10.0.0.2", "20261202000000"}}
+                    Dim fly As FLYF00.FLY_F
+                    fly.IPNO = row(0)
+                    fly.日付文字 = "2026-12-15 10:00:00.00"
+                    fly.更新日付 = row(1)
+                    fly.GCOUNT = 1
+                    FlyDB01.FLY_GPINS(fly, "FLY明細")
+                Next
+                Press(menu.DELButton)
+                Assert.Equal({"2026-12-15 10:00:00.00|10.0.0.2|  1", "2026-12-15 10:00:00.00|10.0.0.1|  1"},
+                             menu.meidat.Rows.Cast(Of DataGridViewRow)().Select(Function(r) String.Join("|", r.Cells.Cast(Of DataGridViewCell)().Select(Function(c) c.Value))))
+                Assert.Equal("2", menu.LBLCount.Text.Trim())
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub ReleaseByHandDeletesTheRuleAndTheRowAndNeedsASelection()
+        Run(Sub()
+                Dim menu As FlyMenu = Start()
+                WriteLog(Text.Encoding.Unicode, Address)
+                Press(menu.OKButton)
+                Press(menu.DELButton)
+                menu.meidat.CurrentCell = menu.meidat.Rows(0).Cells(0)
+                Press(menu.meidat)
+                Assert.Contains("[" & Address & "] 受信規則より削除しますか？", Dialogs)
+                Assert.Equal("", FirewallRules())
+                Assert.Empty(Rows("SELECT * FROM FLY明細", "IPNO"))
+                Assert.Contains(Address & "|PASS", Rows("SELECT * FROM FLYTRN", "IPNO", "処理"))
+                Assert.Equal(0, menu.meidat.Rows.Count)
+                Assert.Equal("[" & Address & "] を解放", menu.LBLDELMSG.Text)
+                Press(menu.meidat)
+                Assert.Equal("情報を選択して下さい。", Dialogs.Last())
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub AutoModeBlocksNewAddressesAndReleasesOldOnesUntilStopped()
+        Run(Sub()
+                Dim menu As FlyMenu = Start()
+                Dim old As FLYF00.FLY_F
+                old.IPNO = "10.9.9.9"
+                old.更新日付 = Format(Now.AddHours(-2), "yyyyMMddHHmmss")
+                FlyDB01.FLY_GPINS(old, "FLY明細")
+                File.WriteAllText(Environment.GetEnvironmentVariable("NETSH_RULES"), "name=10.9.9.9 dir=in action=block remoteip=10.9.9.9" & vbLf)
+                WriteLog(Text.Encoding.Unicode, Address)
+                Answer = Function(f, text)
+                             If Not text.Contains("最小化") Then Return False
+                             f.DialogResult = DialogResult.No
+                             Return True
+                         End Function
+                OnTick = Sub()
+                             If menu.LBLDELMSG.Text.Contains("10.9.9.9") AndAlso FirewallRules() = BlockRule & vbLf Then
+                                 OnTick = Nothing
+                                 menu.BeginInvoke(New Action(Sub() Press(menu.StopButton)))
+                             End If
+                         End Sub
+                Press(menu.AutoButton)
+                Assert.Contains("自動処理を始動しますか？", Dialogs)
+                Assert.Contains("処理を中止しますか？", Dialogs)
+                Assert.Equal({Address}, Rows("SELECT * FROM FLY明細", "IPNO"))
+                Assert.Contains("[自動処理]　　　 " & vbTab & "停止しました。ユーザーによる停止。", MyLog("処理"))
+                Assert.True(menu.AutoButton.Enabled)
             End Sub)
     End Sub
 End Class
