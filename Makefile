@@ -1,7 +1,7 @@
 # Build, test and start of FlySwatter under Mono (see README.md).
 OUT := src/bin/Release/net48
 TESTOUT := tests/bin/Release/net48
-RUNNER := $(HOME)/.nuget/packages/xunit.runner.console/2.9.3/tools/net48
+RUNNER = $(shell dotnet nuget locals global-packages --list | sed "s/^global-packages: //")xunit.runner.console/2.9.3/tools/net48
 APP := /FLYSWAT
 TESTDIR := /FLYTEST
 STUBENV = MONO_IOMAP=all LD_PRELOAD=$(1)/stubs/libshell.so PATH=$(1)/stubs:$$PATH

@@ -10,6 +10,22 @@
 #include <strings.h>
 #include <unistd.h>
 
+static int (*real_access)(const char *, int);
+static int (*real_execve)(const char *, char *const[], char *const[]);
+static char textview[PATH_MAX];
+
+/* Resolved at load, as after Mono's fork only plain calls are safe in the child; access() may be
+   called by another library's constructor before this one runs. */
+__attribute__((constructor)) static void init(void)
+{
+    Dl_info self;
+    if (!real_access) real_access = dlsym(RTLD_NEXT, "access");
+    real_execve = dlsym(RTLD_NEXT, "execve");
+    dladdr((void *)init, &self);
+    snprintf(textview, sizeof textview, "%s", self.dli_fname);
+    strcpy(strrchr(textview, '/') + 1, "textview");
+}
+
 static const char *kind(const char *path)
 {
     const char *dot = path ? strrchr(path, '.') : NULL;
@@ -20,30 +36,24 @@ static const char *kind(const char *path)
 
 int access(const char *path, int mode)
 {
-    int (*real)(const char *, int) = dlsym(RTLD_NEXT, "access");
-    return real(path, kind(path) ? mode & ~X_OK : mode);
+    if (!real_access) real_access = dlsym(RTLD_NEXT, "access");
+    return real_access(path, kind(path) ? mode & ~X_OK : mode);
 }
 
 int execve(const char *path, char *const argv[], char *const envp[])
 {
-    int (*real)(const char *, char *const[], char *const[]) = dlsym(RTLD_NEXT, "execve");
     const char *k = kind(path);
-    char script[PATH_MAX];
-    Dl_info self;
-    if (!k) return real(path, argv, envp);
+    if (!k) return real_execve(path, argv, envp);
     if (!strcasecmp(k, ".bat")) {
         char *const sh[] = {"/bin/sh", (char *)path, NULL};
-        return real(sh[0], sh, envp);
+        return real_execve(sh[0], sh, envp);
     }
     if (!strcasecmp(k, ".chm")) {
         char *const viewer[] = {"/usr/bin/xchm", (char *)path, NULL};
-        return real(viewer[0], viewer, envp);
+        return real_execve(viewer[0], viewer, envp);
     }
-    dladdr((void *)execve, &self);
-    snprintf(script, sizeof script, "%s", self.dli_fname);
-    snprintf(strrchr(script, '/') + 1, sizeof script - (strrchr(script, '/') + 1 - script), "textview");
     {
-        char *const view[] = {"/bin/sh", script, (char *)path, NULL};
-        return real(view[0], view, envp);
+        char *const view[] = {"/bin/sh", textview, (char *)path, NULL};
+        return real_execve(view[0], view, envp);
     }
 }
