@@ -119,8 +119,9 @@ Public Class BlockTests
                              f.DialogResult = DialogResult.No
                              Return True
                          End Function
+                Dim deadline As Date = Now.AddMinutes(1)
                 OnTick = Sub()
-                             If menu.LBLDELMSG.Text.Contains("10.9.9.9") AndAlso FirewallRules() = BlockRule & vbLf Then
+                             If menu.LBLDELMSG.Text.Contains("10.9.9.9") AndAlso FirewallRules() = BlockRule & vbLf OrElse Now > deadline Then
                                  OnTick = Nothing
                                  menu.BeginInvoke(New Action(Sub() Press(menu.StopButton)))
                              End If
@@ -129,6 +130,7 @@ Public Class BlockTests
                 Assert.Contains("自動処理を始動しますか？", Dialogs)
                 Assert.Contains("処理を中止しますか？", Dialogs)
                 Assert.Equal({Address}, Rows("SELECT * FROM FLY明細", "IPNO"))
+                Assert.Equal(BlockRule & vbLf, FirewallRules())
                 Assert.Contains("[自動処理]　　　 " & vbTab & "停止しました。ユーザーによる停止。", MyLog("処理"))
                 Assert.True(menu.AutoButton.Enabled)
             End Sub)

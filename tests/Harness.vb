@@ -37,8 +37,9 @@ Friend Module Harness
                 End Try
             End Sub)
         ui.SetApartmentState(ApartmentState.STA)
+        ui.IsBackground = True
         ui.Start()
-        ui.Join()
+        Assert.True(ui.Join(TimeSpan.FromMinutes(3)), "the program did not come back")
         If failure IsNot Nothing Then failure.Throw()
     End Sub
 
@@ -83,8 +84,12 @@ Friend Module Harness
             Raise(pc.OKButton, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0))
             Press(pc.ENDButton)
         Else
-            Dim buttons As Object = f.GetType().GetField("msgbox_buttons", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f)
-            f.DialogResult = If(buttons.ToString().StartsWith("YesNo"), DialogResult.Yes, DialogResult.OK)
+            Dim buttons As FieldInfo = f.GetType().GetField("msgbox_buttons", BindingFlags.NonPublic Or BindingFlags.Instance)
+            If buttons Is Nothing Then
+                f.Close()
+            Else
+                f.DialogResult = If(buttons.GetValue(f).ToString().StartsWith("YesNo"), DialogResult.Yes, DialogResult.OK)
+            End If
         End If
     End Sub
 
