@@ -38,13 +38,16 @@ Namespace System.Data.OleDb
     Public Class OleDbParameterCollection
         Friend ReadOnly Items As New List(Of OleDbParameter)
 
+        ' Jet binds by position, so the name and type play no part.
         Public Function Add(ByVal name As String, ByVal type As OleDbType, Optional ByVal size As Integer = 0) As OleDbParameter
-            Items.Add(New OleDbParameter)
-            Return Items(Items.Count - 1)
+            Dim parameter As New OleDbParameter
+            Items.Add(parameter)
+            Return parameter
         End Function
         Public Function AddWithValue(ByVal name As String, ByVal value As Object) As OleDbParameter
-            Add(name, OleDbType.Char).Value = value
-            Return Items(Items.Count - 1)
+            Dim parameter As OleDbParameter = Add(name, OleDbType.Char)
+            parameter.Value = value
+            Return parameter
         End Function
     End Class
 
