@@ -68,6 +68,8 @@ Public Class FlyMenu
         Else
             INI_Clear(GINI_S)
             GINI_S = WA_S
+            Me.Cursor = Cursors.Default
+            Button_VB(True)
         End If
         Return state
     End Function
