@@ -45,6 +45,8 @@ Public Class BlockTests
                 Press(menu.ReadButton)
                 Assert.Contains("ERRORLOG", Dialogs(0))
                 Assert.Equal("INIファイル保守", Dialogs(1))
+                Assert.True(menu.ReadButton.Enabled AndAlso menu.Endbutton.Visible, "the window stays locked")
+                Assert.Equal(Cursors.Default, menu.Cursor)
             End Sub)
     End Sub
 
@@ -61,6 +63,7 @@ Public Class BlockTests
                 WriteLog(Text.Encoding.Unicode, Address)
                 Press(menu.OKButton)
                 Assert.Equal("同一IP " & Address, menu.ToolStripStatusLabel3.Text)
+                Assert.True(menu.ToolStripStatusLabel3.Visible, "the label is not on the status bar")
                 Assert.Equal(BlockRule & vbLf, FirewallRules())
             End Sub)
     End Sub
