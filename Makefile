@@ -7,7 +7,7 @@ TESTDIR := /FLYTEST
 STUBENV = MONO_IOMAP=all LD_PRELOAD=$(1)/stubs/libshell.so PATH=$(1)/stubs:$$PATH
 # mono under the program's name: Mono names another process by its executable, and PrevInstance
 # looks for one named FlySwatter.
-LAUNCHER = ln -f $$(readlink -f $$(command -v mono)) $(1)/FlySwatter 2>/dev/null || cp $$(readlink -f $$(command -v mono)) $(1)/FlySwatter
+LAUNCHER = ln -f $$(readlink -f $$(command -v mono)) $(1)/FlySwatter 2>/dev/null || cp --remove-destination $$(readlink -f $$(command -v mono)) $(1)/FlySwatter
 
 build:
 	dotnet build tests/FlySwatter.Tests.vbproj -c Release
@@ -24,8 +24,9 @@ test: build
 	cd $(TESTDIR) && HOME=$(TESTDIR)/HOME NETSH_RULES=$(TESTDIR)/netsh.rules $(call STUBENV,$(TESTDIR)) \
 		mono xunit.console.exe FlySwatter.Tests.dll -noshadow -parallel none
 
+# The files are replaced, not written into: a copy already running keeps the ones it has loaded.
 run: build
-	mkdir -p $(APP) && cp -r $(OUT)/. $(APP)/
+	mkdir -p $(APP) && cp -r --remove-destination $(OUT)/. $(APP)/
 	$(call LAUNCHER,$(APP))
 	cd $(APP) && $(call STUBENV,$(APP)) ./FlySwatter FlySwatter.exe
 
