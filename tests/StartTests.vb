@@ -4,9 +4,10 @@ Public Class StartTests
     <Fact>
     Public Sub SecondCopyWarnsAndEnds()
         Dim first As Process = Program()
+        Dim second As Process = Nothing
         Try
             Threading.Thread.Sleep(1000)
-            Dim second As Process = Program()
+            second = Program()
             Dim box As String = Nothing
             Assert.True(Threading.SpinWait.SpinUntil(Function()
                                                          box = Window("エラー")
@@ -16,7 +17,10 @@ Public Class StartTests
             Assert.True(second.WaitForExit(10000))
             Assert.False(first.HasExited)
         Finally
-            first.Kill()
+            ' A copy left running would be taken for the first copy by every later start.
+            For Each copy As Process In {first, second}
+                If copy IsNot Nothing AndAlso Not copy.HasExited Then copy.Kill()
+            Next
         End Try
     End Sub
 
