@@ -48,29 +48,33 @@ Module FlyDB00
         Dim FPATH As String
         Dim FNo As Integer = 0
         Dim RecV As Integer = 0
-        Dim FLYW As FLYF00.FLY_F
+        ' A record of fixed length: FL_Y_F's strings are written at their VBFixedString widths.
+        Dim FLYW As FLYF00.FL_Y_F
         ER_String = ""
         Try
-            FLYF00.Fly_Clear(FLYW)
             FLYW.IPNO = DA.VALMEDEX_IPNO
 
-            If Fly_TGet(FLYW) = 0 Then
+            RET = Fly_TGet(FLYW)
+            If RET = 0 Then
                 Myopen = FreeFile()
 
                 FPATH = UCase(G_PATH & "\FLY\DB") & "\" & TxtRDName
-                FileOpen(1, FPATH, OpenMode.Random, , , Len(FLYW))
+                FileOpen(Myopen, FPATH, OpenMode.Random, , , Len(FLYW))
                 FLYW.日付文字 = IIf(Len(Trim(DA.VALMEDEX_DAYTIME)) > 0, Trim(DA.VALMEDEX_DAYTIME), " ")
                 RecV = LOF(Myopen) \ Len(FLYW) + 1
                 FilePut(Myopen, FLYW, RecV)
                 FileClose(Myopen)
+            ElseIf RET = 999 Then
+                RET = 0
             End If
         Catch ex As Exception
             RET = 1
             ER_String = ex.Message
+            FileClose(Myopen)
         End Try
         Return RET
     End Function
-    Public Function Fly_TGet(ByVal WA_S As FLYF00.FLY_F) As Integer
+    Public Function Fly_TGet(ByVal WA_S As FLYF00.FL_Y_F) As Integer
         Dim RET As Integer = 0
         Dim Myopen As Integer
         Dim ER_String As String = ""
@@ -78,10 +82,9 @@ Module FlyDB00
         Dim FNo As Integer = 0
         Dim GenSu As Integer = 0
         Dim wno As Integer
-        Dim FLYW As FLYF00.FLY_F
+        Dim FLYW As FLYF00.FL_Y_F
         Dim FLY_Nul As FLYF00.FLY_F
         ER_String = ""
-        FLYF00.Fly_Clear(FLYW)
         Try
             Myopen = FreeFile()
             FPATH = UCase(G_PATH & "\FLY\DB") & "\" & TxtRDName
@@ -99,6 +102,7 @@ Module FlyDB00
         Catch ex As Exception
             RET = 1
             ER_String = ex.Message
+            FileClose(Myopen)
         End Try
 
         Return RET

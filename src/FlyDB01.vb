@@ -531,7 +531,7 @@ Module FlyDB01
     ''       機能      : DBよりの新規追加
     ''       返り値    : 0:正常 -1:エラー
     ''========================================================================
-    Public Function FLY_GTRNPINS(ByRef DA As FLY_F, ByVal TblName As String) As Integer
+    Public Function FLY_GTRNPINS(ByRef DA As FLYT_F, ByVal TblName As String) As Integer
         Dim sTname As String
         Dim sSQL As String = ""
         Dim StatusFlg As Integer = 0
@@ -578,7 +578,7 @@ Module FlyDB01
             myCommand.Parameters.Add("@IPNO", System.Data.OleDb.OleDbType.Char, 20).Value = Trim(DA.IPNO)
             myCommand.Parameters.Add("@日付文字", System.Data.OleDb.OleDbType.Char, 30).Value = IIf(Len(Trim(DA.日付文字)) > 0, Trim(DA.日付文字), "")
             myCommand.Parameters.Add("@更新日付", System.Data.OleDb.OleDbType.Char, 30).Value = IIf(Len(Trim(DA.更新日付)) > 0, Trim(DA.更新日付), "")
-            myCommand.Parameters.Add("@更新日付", System.Data.OleDb.OleDbType.Char, 30).Value = IIf(Len(Trim(DA.更新日付)) > 0, Trim(DA.更新日付), "")
+            myCommand.Parameters.Add("@処理", System.Data.OleDb.OleDbType.Char, 10).Value = IIf(Len(Trim(DA.処理)) > 0, Trim(DA.処理), "")
 
             myConnection.Open()
             '------------------------------------------------------
@@ -801,7 +801,7 @@ Module FlyDB01
         sTname = TblName
         sWork = ""
         ' 1 is the "no match" result. DA is replaced only when a row is read, so on 1 or -1 the
-        ' caller's record is left as it was passed in.
+        ' caller's record is left as it was passed in, but for ER_String on -1.
         StatusFlg = 1
         FLY_Clear(DA1)
         '***********************
@@ -855,6 +855,7 @@ Module FlyDB01
         Catch ex As Exception
             StatusFlg = -1
             sWork = ex.Message
+            DA.ER_String = sWork
             ' 見つかりませんでした 等をチェック
             If InStr(sWork, "見つかりません") <> 0 Then
                 lCount = 0
@@ -1070,7 +1071,7 @@ Module FlyDB01
         '********************************************
         Dim sTname As String
         ' DA1 is filled first and handed to DA only on a match, so a failed or empty read leaves
-        ' DA as it was.
+        ' DA as it was, but for ER_String on a failed one.
         Dim DA1 As New FLYT_F()
         '********************************************
         ' DB接続関係変数
@@ -1146,6 +1147,7 @@ Module FlyDB01
         Catch ex As Exception
             StatusFlg = -1
             sWork = ex.Message
+            DA.ER_String = sWork
             ' 見つかりませんでした 等をチェック
             If InStr(sWork, "見つかりません") <> 0 Then
                 lCount = 0
@@ -1660,6 +1662,7 @@ Module FlyDB01
         ' *****************************************
         StatusFlg = 1
         WAIT_Clear(DA1)
+        DA1.登録番号 = DA.登録番号
 
         ' *****************************************
         '

@@ -23,7 +23,7 @@ Public Class FlyMenu
     Dim StartY As Integer = 0
     Dim L_enc As System.Text.Encoding = System.Text.Encoding.GetEncoding(932)
 
-    Private Declare Ansi Function CopyFile Lib "kernel32" Alias "CopyFileA" (ByVal SrcFile As String, ByVal DestFile As String, ByVal Exists As Long) As Long
+    Private Declare Ansi Function CopyFile Lib "kernel32" Alias "CopyFileA" (ByVal SrcFile As String, ByVal DestFile As String, ByVal Exists As Integer) As Integer
 
     Private Function File_ddList() As Integer
         Dim LWK_FOLDER As String = ""
@@ -132,7 +132,7 @@ Public Class FlyMenu
             FListBox.Items.Clear()
             workInt = -1
 
-            workInt = UBound(files, 1)
+            workInt = workInt2 - 1
 
             For workCnt = 0 To workInt
                 FListBox.Items.Add(files(workCnt))
@@ -763,7 +763,7 @@ Public Class FlyMenu
     End Function
     Private Sub Text_Act(ByVal Sno As Integer)
         Dim i As Integer = 0
-        ToolTip1 = New System.Windows.Forms.ToolTip()
+        If ToolTip1 Is Nothing Then ToolTip1 = New System.Windows.Forms.ToolTip()
 
         Me.ToolTip1.IsBalloon = True
         Me.ToolTip1.ToolTipTitle = "メッセージ"
@@ -1964,6 +1964,10 @@ noend:
                     FlyPC.ShowDialog(Me)
                     INI_Clear(AGINI_S)
                     Mstate = InI_Get(AGINI_S)
+                    If Mstate = 0 Then
+                        INI_Clear(GINI_S)
+                        GINI_S = AGINI_S
+                    End If
 
                 End If
 
@@ -2253,6 +2257,10 @@ noend:
                                 Fly_Read()
                             End If
                         End If
+                        If state <> 0 Then
+                            MessageBox.Show("[" + Trim(wDEL_S.VALMEDEX_IPNO) + "] を解放出来ませんでした。", "メッセージ")
+                            state = 0
+                        End If
                     Else
                         state = 0
                     End If
@@ -2260,8 +2268,8 @@ noend:
             End If
 
         End With
-        ' state stays 1 when no row is selected or the row has no IP. A "No" answer sets it to 0,
-        ' so no message is shown.
+        ' state stays 1 when no row is selected or the row has no IP. A release, done or not, and
+        ' a "No" answer set it to 0, so no message is shown.
         If state <> 0 Then
             MessageBox.Show("情報を選択して下さい。", "メッセージ")
         End If

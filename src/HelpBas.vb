@@ -56,8 +56,8 @@ Module HelpBas
             PNM = p.ProcessName
         Catch ex As Exception
             ErrMsg = ex.Message
-            ' Only the Japanese or English message text adds the folder to the error.
-            If InStr(ErrMsg, "見つかりません") <> 0 Or InStr(ErrMsg, "Could not find file") <> 0 Then
+            ' A missing manual, whatever the wording of the system's message, adds the folder to the error.
+            If InStr(ErrMsg, "見つかりません") <> 0 Or InStr(ErrMsg, "Could not find file") <> 0 Or Not System.IO.File.Exists(FullNam) Then
                 MessageBox.Show(ErrMsg & ControlChars.Lf & " 操作マニュアル '" & Fnam &
                 ControlChars.Lf & " 指定場所 " & Dname,
                   "エラー", MessageBoxButtons.OK, MessageBoxIcon.Error)

@@ -551,12 +551,13 @@ Module LibMain
                 If maxname > 0 Then Lf_hHM = CInt(strinlist(1)) * 6
             End If
 
-            Dim LC_YY As Integer = Val(Format(Now, "yyyy"))
-            Dim LC_MM As Integer = Val(Format(Now, "MM"))
-            Dim LC_DD As Integer = Val(Format(Now, "dd"))
-            Dim LC_HH As Integer = Val(Format(Now, "HH"))
-            Dim LC_MI As Integer = Val(Format(Now, "mm"))
-            Dim LC_SS As Integer = Val(Format(Now, "ss"))
+            Dim LC_T As Date = Now
+            Dim LC_YY As Integer = Val(Format(LC_T, "yyyy"))
+            Dim LC_MM As Integer = Val(Format(LC_T, "MM"))
+            Dim LC_DD As Integer = Val(Format(LC_T, "dd"))
+            Dim LC_HH As Integer = Val(Format(LC_T, "HH"))
+            Dim LC_MI As Integer = Val(Format(LC_T, "mm"))
+            Dim LC_SS As Integer = Val(Format(LC_T, "ss"))
 
             ' Rebuilding from formatted parts drops fractions of a second.
             Dim LC_NOW As New System.DateTime(LC_YY, LC_MM, LC_DD, LC_HH, LC_MI, LC_SS)
@@ -611,16 +612,17 @@ Module LibMain
     '日付設定現月
     Public Function Hizuke_PastM() As String
         Dim LW_BYTE As Integer = 0
+        Dim LC_T As Date = Now
 
         ' AddMonths keeps the day when it exists and otherwise clamps to the month's last day,
         ' e.g. the 31st becomes the 30th.
-        Dim Lmasu As Integer = System.DateTime.Now.AddMonths(-1).Month
+        Dim Lmasu As Integer = LC_T.AddMonths(-1).Month
 
-        Dim LC_YY As Integer = Val(Format(Now.AddMonths(-1), "yyyy"))
-        Dim LC_MM As Integer = Val(Format(Now.AddMonths(-1), "dd"))
-        Dim LC_HH As Integer = Val(Format(Now, "HH"))
-        Dim LC_MI As Integer = Val(Format(Now, "mm"))
-        Dim LC_SS As Integer = Val(Format(Now, "ss"))
+        Dim LC_YY As Integer = Val(Format(LC_T.AddMonths(-1), "yyyy"))
+        Dim LC_MM As Integer = Val(Format(LC_T.AddMonths(-1), "dd"))
+        Dim LC_HH As Integer = Val(Format(LC_T, "HH"))
+        Dim LC_MI As Integer = Val(Format(LC_T, "mm"))
+        Dim LC_SS As Integer = Val(Format(LC_T, "ss"))
 
         Dim LC_NOW As New System.DateTime(LC_YY, Lmasu, LC_MM, LC_HH, LC_MI, LC_SS)
 

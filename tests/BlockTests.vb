@@ -122,6 +122,8 @@ Public Class BlockTests
                              f.DialogResult = DialogResult.No
                              Return True
                          End Function
+                Dim tips As Reflection.FieldInfo = GetType(FlyMenu).GetField("ToolTip1", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+                Dim tip As Object = tips.GetValue(menu)
                 Dim deadline As Date = Now.AddMinutes(1)
                 OnTick = Sub()
                              If menu.LBLDELMSG.Text.Contains("10.9.9.9") AndAlso FirewallRules() = BlockRule & vbLf OrElse Now > deadline Then
@@ -136,6 +138,30 @@ Public Class BlockTests
                 Assert.Equal(BlockRule & vbLf, FirewallRules())
                 Assert.Contains("[自動処理]　　　 " & vbTab & "停止しました。ユーザーによる停止。", MyLog("処理"))
                 Assert.True(menu.AutoButton.Enabled)
+                Assert.Same(tip, tips.GetValue(menu))
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub RecordFileKeepsEachAddressOnceAndTransactionInsertKeepsItsProcessing()
+        Run(Sub()
+                Start()
+                Dim trn As FLYF00.FLYT_F
+                trn.IPNO = "10.0.0.3"
+                trn.更新日付 = "20261215100000"
+                trn.処理 = "BLOCK"
+                Assert.Equal(0, FlyDB01.FLY_GTRNPINS(trn, "FLYTRN"))
+                Assert.Equal({"10.0.0.3|BLOCK"}, Rows("SELECT * FROM FLYTRN", "IPNO", "処理"))
+                Dim block As Ini0000.INI_F
+                block.VALMEDEX_DAYTIME = "2026-12-15 10:00"
+                For Each ip As String In {"10.0.0.1", "10.0.0.2", "10.0.0.1"}
+                    block.VALMEDEX_IPNO = ip
+                    Assert.Equal(0, FlyDB00.Fly_TPUT(block))
+                Next
+                Dim records As String = File.ReadAllText(Root & "/FLY/DB/FLY管理.TXT")
+                Assert.Equal("2026-12-15 10:00    10.0.0.1            2026-12-15 10:00    10.0.0.2            ", records)
+                Directory.Delete(Root & "/FLY/DB", True)
+                Assert.Equal(1, FlyDB00.Fly_TPUT(block))
             End Sub)
     End Sub
 End Class

@@ -12,6 +12,19 @@ Public Class SettingsTests
                 GINI_S = Nothing
                 Start()
                 Assert.Equal(LogDir, GINI_S.VALMEDEX_LOGFD)
+                ' The INI made at a start is taken also when its dialog is closed without 終了.
+                Answer = Function(f, text)
+                             Dim pc As FlyPC = TryCast(f, FlyPC)
+                             If pc Is Nothing Then Return False
+                             pc.TLOGFRD.Text = LogDir
+                             Raise(pc.OKButton, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0))
+                             pc.Close()
+                             Return True
+                         End Function
+                File.Delete(Root & "/FLY/LOG/FLY.INI")
+                GINI_S = Nothing
+                Start()
+                Assert.Equal(LogDir, GINI_S.VALMEDEX_LOGFD)
             End Sub)
     End Sub
 
@@ -60,6 +73,12 @@ Public Class SettingsTests
                 Press(menu.WaitChk)
                 Assert.Equal("  2.5", menu.Thun.Text)
                 Assert.True(menu.Thun.Enabled)
+                wait.登録番号 = 2
+                wait.WAITHUN = 4
+                FlyDB01.WAIT_GINS(wait)
+                wait.WAITHUN = 0
+                Assert.Equal(0, FlyDB01.WAIT_Ginput(wait))
+                Assert.Equal({2.0!, 4.0!}, {wait.登録番号, wait.WAITHUN})
             End Sub)
     End Sub
 

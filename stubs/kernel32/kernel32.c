@@ -153,12 +153,12 @@ int WritePrivateProfileStringA(const char *app, const char *key, const char *val
 }
 
 /* Copies src to dst; with fail_if_exists 0 an existing dst is overwritten. Non-zero on success. */
-long CopyFileA(const char *src, const char *dst, long fail_if_exists)
+int CopyFileA(const char *src, const char *dst, int fail_if_exists)
 {
     char *from = unix_path(src), *to = unix_path(dst), buf[65536];
     FILE *in = fopen(from, "rb"), *out = NULL;
     size_t got;
-    long ok = 0;
+    int ok = 0;
     if (in && !(fail_if_exists && (out = fopen(to, "rb")))) {
         out = fopen(to, "wb");
         ok = out != NULL;
