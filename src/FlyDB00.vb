@@ -46,7 +46,6 @@ Module FlyDB00
         Dim Myopen As Integer
         Dim ER_String As String = ""
         Dim FPATH As String
-        Dim FNo As Integer = 0
         Dim RecV As Integer = 0
         ' A record of fixed length: FL_Y_F's strings are written at their VBFixedString widths.
         Dim FLYW As FLYF00.FL_Y_F
@@ -79,11 +78,9 @@ Module FlyDB00
         Dim Myopen As Integer
         Dim ER_String As String = ""
         Dim FPATH As String
-        Dim FNo As Integer = 0
         Dim GenSu As Integer = 0
         Dim wno As Integer
         Dim FLYW As FLYF00.FL_Y_F
-        Dim FLY_Nul As FLYF00.FLY_F
         ER_String = ""
         Try
             Myopen = FreeFile()
@@ -112,7 +109,6 @@ Module FlyDB00
         Dim RET As Integer = 0
         Dim FilePath As String = ""
         Dim logDP As String = G_PATH
-        Dim logstr As String = ""
         Dim MBat As String = ""
 
         Select Case Sno

@@ -148,7 +148,6 @@ Module FlyDB01
     ''                 : FLY明細 作成
     ''========================================================================
     Public Function FLY001_Open(ByVal act As Integer) As Integer
-        Dim GFLNM As String = ""
         Dim StatusFlg As Integer
         Dim tblName As String = ""
         Dim TYPStr As String = ""
@@ -255,7 +254,6 @@ Module FlyDB01
     ''                 : FLYTRN 作成
     ''========================================================================
     Public Function FLY002_Open(ByVal act As Integer) As Integer
-        Dim GFLNM As String = ""
         Dim StatusFlg As Integer
         Dim tblName As String = ""
         Dim TYPStr As String = ""
@@ -351,7 +349,6 @@ Module FlyDB01
     ''                 : WAITTBL 作成
     ''========================================================================
     Public Function FLY003_Open(ByVal act As Integer) As Integer
-        Dim GFLNM As String = ""
         Dim StatusFlg As Integer
         Dim tblName As String = ""
         Dim TYPStr As String = ""
@@ -719,7 +716,6 @@ Module FlyDB01
         Dim StatusFlg As Integer = 0
         Dim myConnection As System.Data.OleDb.OleDbConnection
         Dim myCommand As System.Data.OleDb.OleDbCommand
-        Dim myReader As System.Data.OleDb.OleDbDataReader
         '
         StatusFlg = 0
         DA.ER_String = ""
@@ -792,9 +788,7 @@ Module FlyDB01
         '********************************************
         Dim sSQL As String = ""
         Dim sWork As String = ""
-        Dim lRecodeCount As Long = 0
         Dim StatusFlg As Integer = 0
-        Dim cntFlg As Integer = 0
         Dim lCount As Long
 
         '***********************
@@ -957,7 +951,6 @@ Module FlyDB01
         Dim StatusFlg As Integer = 0
         Dim myConnection As System.Data.OleDb.OleDbConnection
         Dim myCommand As System.Data.OleDb.OleDbCommand
-        Dim myReader As System.Data.OleDb.OleDbDataReader
         '
         StatusFlg = 0
         DA.ER_String = ""
@@ -1020,7 +1013,6 @@ Module FlyDB01
         Dim StatusFlg As Integer = 0
         Dim myConnection As System.Data.OleDb.OleDbConnection
         Dim myCommand As System.Data.OleDb.OleDbCommand
-        Dim myReader As System.Data.OleDb.OleDbDataReader
         '
         StatusFlg = 0
         DA.ER_String = ""
@@ -1084,9 +1076,7 @@ Module FlyDB01
         '********************************************
         Dim sSQL As String = ""
         Dim sWork As String = ""
-        Dim lRecodeCount As Long = 0
         Dim StatusFlg As Integer = 0
-        Dim cntFlg As Integer = 0
         Dim lCount As Long
 
         '***********************
@@ -1159,7 +1149,6 @@ Module FlyDB01
         Return (StatusFlg)
     End Function
     Public Function FLEBAT_Open(ByVal act As Integer) As Integer
-        Dim GFLNM As String = ""
         Dim StatusFlg As Integer
         Dim tblName As String = ""
         Dim TYPStr As String = ""
@@ -1262,7 +1251,6 @@ Module FlyDB01
     ''========================================================================
     Public Function TSP_SETChk(ByRef DA As TSP_F) As Integer
         Dim DA1 As TSP_F
-        Dim WK_STR As String = ""
         Dim DA2 As New TSP_F()
         Dim StatusFlg As Integer = 0
 

@@ -26,12 +26,9 @@ Public Class FlyMenu
     Private Declare Ansi Function CopyFile Lib "kernel32" Alias "CopyFileA" (ByVal SrcFile As String, ByVal DestFile As String, ByVal Exists As Integer) As Integer
 
     Private Function File_ddList() As Integer
-        Dim LWK_FOLDER As String = ""
         Dim FolderName As String = ""
         Dim FilePath As String = ""
         Dim fileList As String = ""
-        Dim sts As Integer = 0
-        Dim dirList As New System.Text.StringBuilder("")
         Dim states As Integer = 0
         FilePath = ""
         FolderName = ""
@@ -74,21 +71,15 @@ Public Class FlyMenu
         Return state
     End Function
     Private Function File_List() As Integer
-        Dim LWK_FOLDER As String = ""
         Dim FolderName As String = ""
         Dim FilePath As String = ""
-        Dim fileList As String = ""
         Dim state As Integer = 0
         Dim workInt As Integer = 0
         Dim workInt2 As Integer
         Dim workLong As Long = 0
-        Dim FPath As String = ""
-        Dim dirList As New System.Text.StringBuilder("")
-        Dim states As Integer = 0
 
         FilePath = ""
         FolderName = ""
-        Dim MemoMSG As String
         'カーソルをビジー状態にする
         Me.Cursor = Cursors.WaitCursor
         Button_VB(False)
@@ -157,13 +148,8 @@ Public Class FlyMenu
 
     End Function
     Private Function File_OLDList() As Integer
-        Dim LWK_FOLDER As String = ""
         Dim FolderName As String = ""
-        Dim FilePath As String = ""
-        Dim fileList As String = ""
-        Dim MemoMSG As String
         Dim state As Integer
-        Dim dirList As New System.Text.StringBuilder("")
         'カーソルをビジー状態にする
         Me.Cursor = Cursors.WaitCursor
         Button_VB(False)
@@ -179,9 +165,6 @@ Public Class FlyMenu
     Private Function Inp_CHK() As Integer
         Dim WA_S As WAIT_F
         Dim wworks As Integer = 0
-        Dim WaitSTR As String
-        Dim WorkSng As Single
-        Dim states As Integer = 0
         Dim wchk As Integer = 0
 
         For wchk = 0 To 1
@@ -365,15 +348,9 @@ Public Class FlyMenu
         Dim RJFROM As String
         Dim RTIME As String
 
-        Dim rSno As Integer
         Dim ichi, bbtm As Single
-        Dim RNO As Single = 0
-        Dim ii As Integer
-        Dim RGCOUNT As String
         Dim LLEAD As Integer
         Dim WINT, mcnt As Integer
-        Dim wworks As Integer = 0
-        Dim WRSTR As String
         RTIME = "0"
         ichi = 0
         bbtm = 0
@@ -475,9 +452,6 @@ Public Class FlyMenu
     End Sub
     Private Function Fly_Read() As Integer
         Dim WF_S As FLY_F
-        Dim WW_S As INI_F
-        Dim werr As String = ""
-        Dim wvl As Long
         Dim MySelect As String
         Dim selcnt As Long
         Dim sts As Integer = 0
@@ -544,10 +518,7 @@ Public Class FlyMenu
     Private Function Fly_Aditm() As Integer
 
         Dim WF_S As FLY_F
-        Dim WW_S As INI_F
 
-        Dim werr As String = ""
-        Dim wvl As Long
         Dim MySelect As String
         Dim tablename As String = "FLY明細"
         Dim stor As String = ""
@@ -616,14 +587,12 @@ Public Class FlyMenu
 
 
         Dim WA_S As FLY_F
-        Dim WW_S As INI_F
         Dim sts As Integer = 0
         Dim MySelect As String
         Dim tbname As String = "FLY明細"
         Dim WKIGen As String = ""
         Dim stor As String = ""
         Dim WHTime As Single = 1
-        Dim WAS_S As FLYT_F
 
         Fly_Clear(WA_S)
 
@@ -719,14 +688,10 @@ Public Class FlyMenu
 
     End Function
     Private Function Fly_TRead(ByRef WA_S As FLY_F) As Integer
-        Dim WF_S As FLY_F
-        Dim INI_S As INI_F
-        Dim wERR As String = ""
         Dim wLST As Integer
         Dim sts As Integer = 0
         Dim bnum As Integer = 0
-        Dim mg As Integer = 0
-        Dim FN, FNA As String
+        Dim FN As String
         Dim stor As String = ""
 
 
@@ -1068,7 +1033,6 @@ Public Class FlyMenu
         Dim WhIP As Integer = 0
         Dim ruhit1 As Integer
         Dim rang As Long = 0
-        Dim selcnt As Long = 0
         Dim errorMSG As String = ""
 
         INI_Clear(RA_S)
@@ -1210,12 +1174,9 @@ Public Class FlyMenu
         Dim rc As Long
         Dim Wforuda As String = G_PATH + "\FLY\LOG\ERRORLOG"
         Dim WFmeisy As String = ""
-        Dim Wfolda As String = ""
-        Dim ws As String = ""
 
 
         Dim wErrorLog As String = ""
-        Dim rco As Long = 0
         Dim rsize As Long = 0
         Dim states As Integer = 0
         Try
@@ -1361,13 +1322,11 @@ Public Class FlyMenu
     End Sub
     Private Function TXT_FONTGet() As Integer
 
-        Dim WFname As String = G_PATH + "\FLY\LOG"
         Dim wffp As String = ""
 
         Dim enc As Encoding = Nothing
         Dim WFFINS As String = "ERRORLOG"
         Dim wfl As System.IO.FileStream
-        Dim w As Integer
         Dim sts As Integer
         sts = 1
 
@@ -1508,7 +1467,6 @@ Public Class FlyMenu
     End Function
 
     Private Function Txt_UPD2() As Integer
-        Dim wffper As String
         Dim w続き As String
         Dim state As Integer = 0
         Dim WFname As String = G_PATH + "\FLY\LOG\ERRORLOG"
@@ -1523,7 +1481,6 @@ Public Class FlyMenu
 
     End Function
     Private Function Txt_UPD(ByRef DA As INI_F) As Integer
-        Dim wsnomsg As String = ""
         Dim state As Integer
         Dim wcno As Integer
         Dim Wforuda As String = ""
@@ -1533,10 +1490,8 @@ Public Class FlyMenu
         Dim W1DAYTIME As String = ""
         Dim W1STR As String = ""
         Dim sch As IO.StreamReader
-        Dim wch As Integer = 0
         Dim wstr As String = ""
         Dim wIP As String = ""
-        Dim ichk() As Integer
         Dim ldex As Integer = 0
         L_FORUDA = G_PATH + "\FLY\LOG"
         L_Font = ""
@@ -1649,59 +1604,29 @@ Public Class FlyMenu
     End Function
 
     Private Function Txt_UPDbk() As Integer
-        Dim wsnomsg As String = ""
         Dim state As Integer
         Dim wlcount As Integer = 0
         Dim wland As Integer = 0
         Dim grecno As Long
         Dim readCnt As Long
-        Dim SW(3) As String
         Dim messageStr As String
         Dim messageSplit() As String
-        Dim messageSplitAll() As String
         Dim WfrontChk As Integer = 0
-        Dim Wuf As String = ""
         Dim Wforuda As String = ""
-        Dim W3STR As String = ""
-        Dim W2STR As String = ""
-        Dim W1STR As String = ""
-        Dim WdxxSTR As String = ""
         Dim wstr As String = ""
-        Dim WfronONOFF As Integer = 0
-        Dim wrcode As Integer = 0
         Dim WdxC As Integer = 0
         Dim W3MAX As Integer = 0
-        Dim WSYS() As String
 
         Dim ChkSTR As String = ""
 
         Dim Wmessage As String = ""
-        Dim messageID As String = ""
-        Dim W1IPNO As String = ""
-        Dim W2IPNO As String = ""
-        Dim W1DAYTIME As String = ""
-        Dim W2DAYTIME As String = ""
-        Dim WOKSTR As String = ""
-        Dim logonboon As Integer = 0
-        Dim WOKSTR1 As String = ""
 
-        Dim a1 As Integer = 2
-        Dim a2 As Integer = 3
-        Dim ColCnt As Integer = 0
         Dim mR As Long = 0
 
         Dim W分R As String = vbTab
-        Dim W1 As String = ""
         Dim sch As IO.StreamReader
-        Dim c_kisyu As String = ""
-        Dim NG_MST() As INI_F
         Dim nextCnt As Long = 0
         Dim nextFlag As Integer
-        Dim NG_WORK_S As INI_F
-        Dim gyou As String
-        Dim WKtype As Integer = 0
-        Dim wkigen As String
-        Dim MemoMSG As String
 
         L_Font = ""
         If state = 0 Then
@@ -1889,10 +1814,8 @@ noend:
         Dim WHTstr As String = ""
         Dim WORDS As Integer = 0
         Dim WORTIME As Date
-        Dim wKEYSEL As String = ""
         Dim WW_KEY As String = ""
         Dim WW_KEYNO As String = ""
-        Dim MemoMSG As String
         Grid_Set()
         Form_Set(Me, 2)
 
@@ -1901,8 +1824,6 @@ noend:
         INI_Clear(AGINI_S)
 
         WORDS = 0
-        Dim wsnomsg As String = ""
-        Dim wws As String = ""
         Dim WDTm As String
 
 
@@ -2070,7 +1991,6 @@ noend:
 
 
     Private Sub Endbutton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Endbutton.Click
-        Dim WCHKKA As Integer = 100
 
         gsbLogOutput("処理", "[終　了]　　　 　", "ボタンが押されました。", " Date " + Format(Now, "yyyyMMddHHmmss").ToString, "処理リスト", 1)
         ' Setting this first tells the closing handlers that exit came from the End button, so
@@ -2150,8 +2070,6 @@ noend:
 
         gsbLogOutput("処理", "[ブロック削除読込]", "ボタンが押されました。", " Date " + Format(Now, "yyyyMMddHHmmss").ToString, "処理リスト", 1)
 
-        Dim WF_S As FLY_F
-        Dim WINI_S As INI_F
         Fly_Read()
 
         If TIMER_CHK = 0 Then
@@ -2195,10 +2113,7 @@ noend:
         Dim wDEL_S As INI_F
         Dim state As Integer = 1
         Dim CNT As Integer
-        Dim wrec As Integer = 0
         Dim WFilename As String = "FLY明細"
-        Dim a1 As Integer
-        Dim b1 As Integer
         CNT = meidat.Rows.GetRowCount(DataGridViewElementStates.Selected)
         Fly_Clear(WF_S)
         ' DELButton is disabled exactly while a run or auto mode is busy, so it doubles as the
@@ -2278,7 +2193,6 @@ noend:
     Private Sub AutoButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles AutoButton.Click
         Dim AutoChk As Boolean = False
         Dim state As Integer = 0
-        Dim gman As Integer = 0
 
         Dim meMSG As String = ""
 
@@ -2334,17 +2248,9 @@ noend:
     End Sub
     Private Function Auto_ACT() As Integer
         Dim state As Integer = 0
-        Dim WF_S As FLY_F
-        Dim wDEL_S As INI_F
-        Dim MyLOG As String = ""
-        Dim csvFolder As String = ""
-        Dim FlyMode As String = "FLY明細"
-        Dim FlyModes As String
-        Dim MemoMSG As String
         Dim endflg As Integer = 0
         Dim MM As Integer = 0
         Dim WHTime As Single
-        Dim flgspn As Boolean = False
         Application.DoEvents()
 
         If MessageBox.Show("[フォームを最小化しますか？", "確認", MessageBoxButtons.YesNo, MessageBoxIcon.Question) = DialogResult.Yes Then
@@ -2526,7 +2432,6 @@ noend:
     Private Sub KeyButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles KeyButton.Click
         Dim WDay As Date = "00:00:00"
         Dim WKEY2 As New FormKey
-        Dim WW_KEY As String = ""
         VALMEDEX_KEY = 0
         WKEY2.ShowDialog(Me)
         If VALMEDEX_KEY = 1 Then
@@ -2598,15 +2503,7 @@ noend:
     End Sub
 
     Private Sub LGReadButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles LGReadButton.Click
-        Dim wflag As Long
-        Dim wflag2 As Long
         Dim states As Integer = 0
-        Dim WI_S As INI_F
-        Dim wws As String = ""
-        Dim WHTstr As String = ""
-        Dim rang As Long = 0
-        Dim MemoMSG As String
-        Dim runit As UInt64 = 0
 
         ' The button toggles the log panel: if it is showing it is hidden, otherwise the list is
         ' rebuilt.
@@ -2634,7 +2531,6 @@ noend:
         Dim L_logn As String = ""
         Dim FilePath As String
         Dim WHTstr As String = ""
-        Dim wisl As Integer
         Me.Cursor = Cursors.WaitCursor
         Button_VB(False)
 

@@ -16,7 +16,6 @@ Public Class FlyPC
     Private Function Daialog() As Integer
 
         Dim errsw As Integer = 0
-        Dim wk1 As String = ""
         Dim wstr As String
 
         Try
@@ -83,7 +82,6 @@ Public Class FlyPC
         '
         ' ********************************************************************************
         '
-        Dim R_C As Integer
         Dim wc As Integer
         Dim wrk4 As String
         Dim wsw As Integer = 0

@@ -111,7 +111,6 @@ Module Fly_Srv
     Public Function Table_Set() As Integer
         Dim ERR_Flag As Integer
         Dim IEY_STR As String
-        Dim kcd As String = ""
         Dim RET As Integer = 0
         Dim cnt As Integer = 0
 
@@ -174,7 +173,6 @@ Module Fly_Srv
         Dim FPATH As String
         Dim i As Integer
         Dim KenFlg As Integer = 0
-        Dim CHK As Long = CLng(0)
         Dim RET As Integer = 0
         O_YMD = "#"
         O_LIKE = "*"

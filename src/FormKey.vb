@@ -453,8 +453,6 @@ Public Class FormKey
 
         Dim wDA As FLYF00.FLYREG_F
         Dim wSW As Integer
-        Dim wStr As String = ""
-        Dim wNStr As String = ""
         Dim wLDAY As Date = "00:00:00"
         Dim wDay As String = ""
         Dim wLMeisai As Integer
@@ -493,10 +491,7 @@ Public Class FormKey
 
         Dim wDA As FLYF00.FLYREG_F
         Dim wSW As Integer
-        Dim wStr As String = ""
-        Dim wNStr As String = ""
         Dim wLDAY As Date = "00:00:00"
-        Dim wDay As String = ""
         Dim wLMeisai As Integer
 
         wLMeisai = 30

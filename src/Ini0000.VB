@@ -199,8 +199,6 @@ Module Ini0000
         Dim ValS As String = ""
         Dim ADIR As String = ""
         Dim ADRV As String = ""
-        Dim Serv As String = ""
-        Dim AC As String = ""
         Dim i As Integer = 0
         Dim syo As Integer = 0
 

@@ -215,7 +215,6 @@ Module LibMain
         Dim iCount As Integer = 0
         Dim iReturn As Integer = 0
 
-        Dim sItemLists() As String
 
         iCount = LibMain.CountChar(Trim(sItems), """"c)
 
@@ -528,11 +527,9 @@ Module LibMain
     End Function
     '日付時刻
     Public Function DayTime_ParaSet(ByVal Pmm As Single) As String
-        Dim LW_BYTE As Integer = 0
 
         Dim LC_SYORI As String = ""
         Dim LC_RET As String = ""
-        Dim LC_MSG As String = ""
 
         Dim LC_IN As String = Pmm.ToString
         Dim Lf_hKbn As Integer = 0
@@ -580,7 +577,6 @@ Module LibMain
     End Function
     '日付設定現月
     Public Function Hizuke_ParaSet(ByVal symd As Date, ByVal PYY As Integer, ByVal PMM As Integer, ByVal Pdd As Integer, ByVal Sno As Integer) As DateTime
-        Dim LW_BYTE As Integer = 0
         Dim wkymd As Date
 
         wkymd = symd
@@ -611,7 +607,6 @@ Module LibMain
     End Function
     '日付設定現月
     Public Function Hizuke_PastM() As String
-        Dim LW_BYTE As Integer = 0
         Dim LC_T As Date = Now
 
         ' AddMonths keeps the day when it exists and otherwise clamps to the month's last day,
