@@ -140,7 +140,6 @@ Module FlyDB00
         Dim FilePath As String = ""
         Dim logDP As String = G_PATH
         Dim BLCK_PS As String = ""
-        Dim GNO As String = ""
         Dim WT_T As FLYF00.FLYT_F
         Dim BALU As FLYF00.FLYT_F
 
@@ -149,13 +148,11 @@ Module FlyDB00
         Select Case Sno
             Case 0
                 FilePath = "TOMERU.BAT"
-                GNO = DA.VALMEDEX_BLOCK
                 BLCK_PS = "BLOCK "
                 BALU.処理 = "BLOCK"
                 ER_String = "BLOCK 処理"
             Case 1
                 FilePath = "DELETE.BAT"
-                GNO = DA.VALMEDEX_DELETE
                 BLCK_PS = "PASS "
                 BALU.処理 = "PASS"
                 ER_String = "PASS 処理"

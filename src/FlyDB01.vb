@@ -79,7 +79,6 @@ Module FlyDB01
         Dim myCommand As System.Data.OleDb.OleDbCommand
         Dim myReader As System.Data.OleDb.OleDbDataReader
         Dim sFname2 As String = ""
-        Dim iVal As Integer = 0
 
         Dim sSQL As String
 
@@ -87,7 +86,6 @@ Module FlyDB01
         ' empty table therefore both return 0, and only E_String tells them apart.
         FLY_GMax = 0
         sFname2 = ""
-        iVal = 0
         E_String = ""
 
         ' A blank or all-space name returns -99 with no query run. The name is spliced into the
@@ -129,7 +127,6 @@ Module FlyDB01
                 myConnection.Dispose()
                 E_String = ""
             Catch ex As Exception
-                iVal = 1
                 E_String = ex.Message
                 ' 見つかりませんでした 等をチェック
                 If InStr(E_String, "見つかりません") <> 0 Then
@@ -448,14 +445,10 @@ Module FlyDB01
         Dim sTname As String
         Dim sSQL As String = ""
         Dim StatusFlg As Integer = 0
-        Dim sCount As Integer = 0
         Dim myConnection As System.Data.OleDb.OleDbConnection
         Dim myCommand As System.Data.OleDb.OleDbCommand
-        Dim sWork As String = ""
         '
         StatusFlg = 0
-        sCount = 0
-        sWork = ""
         sTname = TblName
         '
         ' ＣＯＭＭＡＮＤの生成
@@ -532,14 +525,10 @@ Module FlyDB01
         Dim sTname As String
         Dim sSQL As String = ""
         Dim StatusFlg As Integer = 0
-        Dim sCount As Integer = 0
         Dim myConnection As System.Data.OleDb.OleDbConnection
         Dim myCommand As System.Data.OleDb.OleDbCommand
-        Dim sWork As String = ""
         '
         StatusFlg = 0
-        sCount = 0
-        sWork = ""
         sTname = TblName
         '
         ' ＣＯＭＭＡＮＤの生成
@@ -610,14 +599,10 @@ Module FlyDB01
         Dim sTname As String
         Dim sSQL As String = ""
         Dim StatusFlg As Integer = 0
-        Dim sCount As Integer = 0
         Dim myConnection As System.Data.OleDb.OleDbConnection
         Dim myCommand As System.Data.OleDb.OleDbCommand
-        Dim sWork As String = ""
         '
         StatusFlg = 0
-        sCount = 0
-        sWork = ""
         sTname = TblName
         '
         ' ＣＯＭＭＡＮＤの生成
@@ -789,7 +774,6 @@ Module FlyDB01
         Dim sSQL As String = ""
         Dim sWork As String = ""
         Dim StatusFlg As Integer = 0
-        Dim lCount As Long
 
         '***********************
         sTname = TblName
@@ -850,10 +834,6 @@ Module FlyDB01
             StatusFlg = -1
             sWork = ex.Message
             DA.ER_String = sWork
-            ' 見つかりませんでした 等をチェック
-            If InStr(sWork, "見つかりません") <> 0 Then
-                lCount = 0
-            End If
             gsbLogOutput("DBERR", "処理 FLY_GINP " & Trim(sTname) & " " & DA.ER_String, "IP " & Trim(DA.IPNO), _
                         " Date " & DA.更新日付, "DBLOGリスト", 1)
         End Try
@@ -869,14 +849,10 @@ Module FlyDB01
         Dim sTname As String
         Dim sSQL As String = ""
         Dim StatusFlg As Integer = 0
-        Dim sCount As Integer = 0
         Dim myConnection As System.Data.OleDb.OleDbConnection
         Dim myCommand As System.Data.OleDb.OleDbCommand
-        Dim sWork As String = ""
         '
         StatusFlg = 0
-        sCount = 0
-        sWork = ""
         sTname = "FLYTRN"
         '
         ' ＣＯＭＭＡＮＤの生成
@@ -1077,7 +1053,6 @@ Module FlyDB01
         Dim sSQL As String = ""
         Dim sWork As String = ""
         Dim StatusFlg As Integer = 0
-        Dim lCount As Long
 
         '***********************
         sTname = "FLYTRN"
@@ -1138,10 +1113,6 @@ Module FlyDB01
             StatusFlg = -1
             sWork = ex.Message
             DA.ER_String = sWork
-            ' 見つかりませんでした 等をチェック
-            If InStr(sWork, "見つかりません") <> 0 Then
-                lCount = 0
-            End If
             gsbLogOutput("DBERR", "処理 FLYT_GPINP " & Trim(sTname) & " " & DA.ER_String, "IP " & Trim(DA.IPNO), _
                         " Date " & DA.更新日付, "DBLOGリスト", 1)
         End Try
@@ -1443,16 +1414,12 @@ Module FlyDB01
         '
         Dim sSQL As String = ""
         Dim StatusFlg As Integer = 0
-        Dim sCount As Integer = 0
         Dim myConnection As System.Data.OleDb.OleDbConnection
         Dim myCommand As System.Data.OleDb.OleDbCommand
-        Dim sWork As String = ""
         '
         '         BATNOの登録
         '
         StatusFlg = 0
-        sCount = 0
-        sWork = ""
         sTname = "BATTIME"
         '
         '
@@ -1572,14 +1539,10 @@ Module FlyDB01
         '
         Dim sSQL As String = ""
         Dim StatusFlg As Integer = 0
-        Dim sCount As Integer = 0
         Dim myConnection As System.Data.OleDb.OleDbConnection
         Dim myCommand As System.Data.OleDb.OleDbCommand
-        Dim sWork As String = ""
         '
         StatusFlg = 0
-        sCount = 0
-        sWork = ""
         sTname = "WAITTBL"
         '
         '

@@ -27,10 +27,8 @@ Public Class FlyMenu
 
     Private Function File_ddList() As Integer
         Dim FolderName As String = ""
-        Dim FilePath As String = ""
         Dim fileList As String = ""
         Dim states As Integer = 0
-        FilePath = ""
         FolderName = ""
 
         FolderName = UCase(G_PATH + "\FLY\MYLOG")
@@ -72,13 +70,11 @@ Public Class FlyMenu
     End Function
     Private Function File_List() As Integer
         Dim FolderName As String = ""
-        Dim FilePath As String = ""
         Dim state As Integer = 0
         Dim workInt As Integer = 0
         Dim workInt2 As Integer
         Dim workLong As Long = 0
 
-        FilePath = ""
         FolderName = ""
         'カーソルをビジー状態にする
         Me.Cursor = Cursors.WaitCursor
@@ -285,11 +281,9 @@ Public Class FlyMenu
         Dim WFName As String
         Dim wffper As String
         Dim states As Integer = 0
-        Dim WorkStr As String = ""
 
 
         wffper = ""
-        WorkStr = ""
         wffp = ""
         WFName = ""
 
@@ -344,21 +338,7 @@ Public Class FlyMenu
         LBVer.Text = "Ver " + Microsoft.VisualBasic.Left(version.ToString, 8)
     End Sub
     Private Sub Grid_ADD(ByVal DA As FLY_F)
-        Dim RDayTime As String
-        Dim RJFROM As String
-        Dim RTIME As String
 
-        Dim ichi, bbtm As Single
-        Dim LLEAD As Integer
-        Dim WINT, mcnt As Integer
-        RTIME = "0"
-        ichi = 0
-        bbtm = 0
-        WINT = 0
-        mcnt = 0
-        LLEAD = 0
-        RDayTime = ""
-        RJFROM = ""
 
 
 
@@ -1621,19 +1601,15 @@ Public Class FlyMenu
 
         Dim Wmessage As String = ""
 
-        Dim mR As Long = 0
 
         Dim W分R As String = vbTab
         Dim sch As IO.StreamReader
-        Dim nextCnt As Long = 0
-        Dim nextFlag As Integer
 
         L_Font = ""
         If state = 0 Then
             state = TXT_FONTGet()
         End If
         grecno = 1
-        nextCnt = 0
         Wforuda = UCase(L_FORUDA)
         ChkSTR = L_NAme
         If InStr(1, Trim(L_Font), "EUC") = 0 Then
@@ -1656,7 +1632,6 @@ Public Class FlyMenu
         End If
         messageStr = sch.ReadLine
 
-        mR = Len(Trim(messageStr))
         ' Lines shorter than 2 characters after trimming are skipped before the data rows.
         Do While Len(Trim(messageStr)) < 2 And sch.Peek() > -1
             messageStr = sch.ReadLine
@@ -1667,7 +1642,6 @@ Public Class FlyMenu
 
             If WfrontChk > 0 Then
                 messageStr = sch.ReadLine
-                mR = Len(Trim(messageStr))
                 Do While Len(Trim(messageStr)) < 2 And sch.Peek() >= 0
                     messageStr = sch.ReadLine
                     If Len(Trim(messageStr)) < 2 Then
@@ -1676,7 +1650,6 @@ Public Class FlyMenu
                 Loop
             End If
             WfrontChk = 1
-            mR = Len(Trim(messageStr))
             If messageStr = Nothing Then
             End If
 
@@ -1737,7 +1710,6 @@ Public Class FlyMenu
                 GoTo noend
             End If
 
-            nextFlag = 0
             readCnt = readCnt + 1
             grecno = grecno + 1
         End While
@@ -1813,7 +1785,6 @@ noend:
         Dim AGINI_S As INI_F
         Dim WHTstr As String = ""
         Dim WORDS As Integer = 0
-        Dim WORTIME As Date
         Dim WW_KEY As String = ""
         Dim WW_KEYNO As String = ""
         Grid_Set()
@@ -1824,11 +1795,8 @@ noend:
         INI_Clear(AGINI_S)
 
         WORDS = 0
-        Dim WDTm As String
 
 
-        WDTm = Format(Now(), "yyyy/MM/dd").ToString
-        WORTIME = "00:00:00"
         Button_VB(True)
 
         LABELCOL(LBL0, 0)

@@ -83,10 +83,8 @@ Public Class FlyPC
         ' ********************************************************************************
         '
         Dim wc As Integer
-        Dim wrk4 As String
         Dim wsw As Integer = 0
 
-        wrk4 = ""
         ' Returns 0 when the input is usable and 1 on the first field that fails.
         Inp_Chk = 0
         '

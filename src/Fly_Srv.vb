@@ -110,11 +110,9 @@ Module Fly_Srv
     End Function
     Public Function Table_Set() As Integer
         Dim ERR_Flag As Integer
-        Dim IEY_STR As String
         Dim RET As Integer = 0
         Dim cnt As Integer = 0
 
-        IEY_STR = ""
         RET = 0
         cnt = 0
 

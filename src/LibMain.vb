@@ -528,7 +528,6 @@ Module LibMain
     '日付時刻
     Public Function DayTime_ParaSet(ByVal Pmm As Single) As String
 
-        Dim LC_SYORI As String = ""
         Dim LC_RET As String = ""
 
         Dim LC_IN As String = Pmm.ToString
@@ -566,7 +565,6 @@ Module LibMain
 
             LC_RET = Format(LC_PASTDT, "yyyyMMddHHmmss").ToString()
 
-            LC_SYORI = Format(Now, "yyyyMMddHHmmss").ToString()
 
         Catch ex As System.Exception
             '例外が発生した時の処理
