@@ -21,7 +21,7 @@ Module FlyDB00
 
                 BA_FLY.IPNO = DA.VALMEDEX_IPNO
                 BA_FLY.日付文字 = IIf(Len(Trim(DA.VALMEDEX_DAYTIME)) > 0, Trim(DA.VALMEDEX_DAYTIME), " ")
-                BA_FLY.更新日付 = Format(Now, "yyyyMMddHHmmss").ToString
+                BA_FLY.更新日付 = Format(Now, "yyyyMMddHHmmss")
 
                 BB_FLY = BA_FLY
                 BB_FLY.SELECT_NO = 0
@@ -34,7 +34,7 @@ Module FlyDB00
             Catch ex As Exception
                 RET = 1
                 ER_String = ex.Message
-                gsbLogOutput("自動", "[Fly_PUT]　 　　 ", ER_String, " Date " & Format(Now, "yyyyMMddHHmmss").ToString, "自動リスト", 1)
+                gsbLogOutput("自動", "[Fly_PUT]　 　　 ", ER_String, " Date " & Format(Now, "yyyyMMddHHmmss"), "自動リスト", 1)
             End Try
 
         End If
@@ -176,7 +176,7 @@ Module FlyDB00
         Catch ex As Exception
             ER_String = ex.Message
             MsgBox("[" & FilePath & "]" & Space(1) & ER_String, MsgBoxStyle.Exclamation, "メッセージ")
-            gsbLogOutput("自動", "[Bat_GO]　　　　 ", ER_String, " Date " & Format(Now, "yyyyMMddHHmmss").ToString, "自動リスト", 1)
+            gsbLogOutput("自動", "[Bat_GO]　　　　 ", ER_String, " Date " & Format(Now, "yyyyMMddHHmmss"), "自動リスト", 1)
             RET = 1
         End Try
 
@@ -192,7 +192,7 @@ Module FlyDB00
             BALU.IPNO = DA.VALMEDEX_IPNO
             BALU.日付文字 = DA.VALMEDEX_DAYTIME
 
-            BALU.更新日付 = Format(Now, "yyyyMMddHHmmss").ToString
+            BALU.更新日付 = Format(Now, "yyyyMMddHHmmss")
             RET = FlyDB01.FLYT_GPINS(BALU)
             If RET = 0 Then
                 FLYF00.FlyT_Clear(WT_T)

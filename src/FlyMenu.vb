@@ -83,7 +83,7 @@ Public Class FlyMenu
         Dim allFilePath() As String = System.IO.Directory.GetFiles(FolderName _
         , "*.Log" _
         , System.IO.SearchOption.AllDirectories)
-        gsbLogOutput("処理", "[ログ確認]フォルダ ", Trim(FolderName), " Date " + Format(Now, "yyyyMMddHHmmss").ToString, "処理リスト", 1)
+        gsbLogOutput("処理", "[ログ確認]フォルダ ", Trim(FolderName), " Date " + Format(Now, "yyyyMMddHHmmss"), "処理リスト", 1)
 
 
         workInt = UBound(allFilePath, 1)
@@ -110,7 +110,7 @@ Public Class FlyMenu
         Catch ex As Exception
             state = 1
 
-            gsbLogOutput("処理", "[ログ確認]エラー　 ", ex.Message, " Date " + Format(Now, "yyyyMMddHHmmss").ToString, "処理リスト", 1)
+            gsbLogOutput("処理", "[ログ確認]エラー　 ", ex.Message, " Date " + Format(Now, "yyyyMMddHHmmss"), "処理リスト", 1)
         End Try
 
 
@@ -124,7 +124,7 @@ Public Class FlyMenu
             For workCnt = 0 To workInt
                 FListBox.Items.Add(files(workCnt))
 
-                gsbLogOutput("処理", "[ログ確認]ファイル ", Trim(files(workCnt)), " Date " + Format(Now, "yyyyMMddHHmmss").ToString, "処理リスト", 1)
+                gsbLogOutput("処理", "[ログ確認]ファイル ", Trim(files(workCnt)), " Date " + Format(Now, "yyyyMMddHHmmss"), "処理リスト", 1)
             Next
             If workInt >= 0 Then
                 FListBox.Visible = True
@@ -132,12 +132,12 @@ Public Class FlyMenu
         Catch ex As Exception
             state = 1
 
-            gsbLogOutput("処理", "[ログ確認]エラー　 ", ex.Message, " Date " + Format(Now, "yyyyMMddHHmmss").ToString, "処理リスト", 1)
+            gsbLogOutput("処理", "[ログ確認]エラー　 ", ex.Message, " Date " + Format(Now, "yyyyMMddHHmmss"), "処理リスト", 1)
         End Try
         If state = 0 Then
             PFBOX.Visible = True
 
-            gsbLogOutput("処理", "[ログ確認]　　　   ", "ログリスト表示。", " Date " + Format(Now, "yyyyMMddHHmmss").ToString, "処理リスト", 1)
+            gsbLogOutput("処理", "[ログ確認]　　　   ", "ログリスト表示。", " Date " + Format(Now, "yyyyMMddHHmmss"), "処理リスト", 1)
         End If
         files = Nothing
         Return state
@@ -478,12 +478,12 @@ Public Class FlyMenu
                 sts = -1
                 WF_S.ER_String = ex.Message
 
-                gsbLogOutput("自動", "[Fly_Read]ERR-1  ", WF_S.ER_String, " Date " + Format(Now, "yyyyMMddHHmmss").ToString, "自動リスト", 1)
+                gsbLogOutput("自動", "[Fly_Read]ERR-1  ", WF_S.ER_String, " Date " + Format(Now, "yyyyMMddHHmmss"), "自動リスト", 1)
             End Try
         Catch ex As Exception
             sts = 1
             stor = ex.Message
-            gsbLogOutput("自動", "[Fly_Read]ERR1   ", WF_S.ER_String, " Date " + Format(Now, "yyyyMMddHHmmss").ToString, "自動リスト", 1)
+            gsbLogOutput("自動", "[Fly_Read]ERR1   ", WF_S.ER_String, " Date " + Format(Now, "yyyyMMddHHmmss"), "自動リスト", 1)
 
         End Try
         '件数取得
@@ -957,7 +957,7 @@ Public Class FlyMenu
             sw.Dispose()
         Catch ex As Exception
             WHTstr = ex.Message
-            gsbLogOutput("自動", "[Txt_BATWrit]　　", WHTstr, " Date " + Format(Now, "yyyyMMddHHmmss").ToString, "自動リスト", 1)
+            gsbLogOutput("自動", "[Txt_BATWrit]　　", WHTstr, " Date " + Format(Now, "yyyyMMddHHmmss"), "自動リスト", 1)
 
             sts = 99
         End Try
@@ -1215,7 +1215,7 @@ Public Class FlyMenu
         ' to reopen the INI settings dialog.
         If Len(Trim(WFmeisy)) > 0 And states <> 99 Then
 
-            gsbLogOutput("処理", "[コピー処理]　　　 ", WFmeisy, " Date " + Format(Now, "yyyyMMddHHmmss").ToString, "処理リスト", 1)
+            gsbLogOutput("処理", "[コピー処理]　　　 ", WFmeisy, " Date " + Format(Now, "yyyyMMddHHmmss"), "処理リスト", 1)
 
 
             MsgBox(WFmeisy, MsgBoxStyle.Exclamation, "メッセージ")
@@ -1741,7 +1741,7 @@ noend:
     Private Sub FlyMenu_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
         If VALMEDEX_END = 0 Then
 
-            gsbLogOutput("処理", "[終了]ボタン以外 ", "Disposed 終了。", " Date " + Format(Now, "yyyyMMddHHmmss").ToString, "処理リスト", 1)
+            gsbLogOutput("処理", "[終了]ボタン以外 ", "Disposed 終了。", " Date " + Format(Now, "yyyyMMddHHmmss"), "処理リスト", 1)
         End If
 
     End Sub
@@ -1935,7 +1935,7 @@ noend:
 
                 Catch ex As Exception
                     WHTstr = ex.Message
-                    gsbLogOutput("処理", "[起　動]時エラー ", WHTstr, " Date " + Format(Now, "yyyyMMddHHmmss").ToString, "処理リスト", 1)
+                    gsbLogOutput("処理", "[起　動]時エラー ", WHTstr, " Date " + Format(Now, "yyyyMMddHHmmss"), "処理リスト", 1)
 
                 End Try
             End If
@@ -1960,7 +1960,7 @@ noend:
 
     Private Sub Endbutton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Endbutton.Click
 
-        gsbLogOutput("処理", "[終　了]　　　 　", "ボタンが押されました。", " Date " + Format(Now, "yyyyMMddHHmmss").ToString, "処理リスト", 1)
+        gsbLogOutput("処理", "[終　了]　　　 　", "ボタンが押されました。", " Date " + Format(Now, "yyyyMMddHHmmss"), "処理リスト", 1)
         ' Setting this first tells the closing handlers that exit came from the End button, so
         ' they do not log it as an unexpected close.
         VALMEDEX_END = 1
@@ -1977,7 +1977,7 @@ noend:
             Me.Cursor = Cursors.WaitCursor
             Button_VB(False)
         End If
-        gsbLogOutput("処理", "[情報セット実行]　", "ボタンが押されました。", " Date " + Format(Now, "yyyyMMddHHmmss").ToString, "処理リスト", 1)
+        gsbLogOutput("処理", "[情報セット実行]　", "ボタンが押されました。", " Date " + Format(Now, "yyyyMMddHHmmss"), "処理リスト", 1)
 
         Text_Act(1)
 
@@ -2004,7 +2004,7 @@ noend:
             Me.Cursor = Cursors.WaitCursor
             Button_VB(False)
         End If
-        gsbLogOutput("処理", "[実　行]　　　   ", "ボタンが押されました。", " Date " + Format(Now, "yyyyMMddHHmmss").ToString, "処理リスト", 1)
+        gsbLogOutput("処理", "[実　行]　　　   ", "ボタンが押されました。", " Date " + Format(Now, "yyyyMMddHHmmss"), "処理リスト", 1)
 
         Text_Act(1)
 
@@ -2026,7 +2026,7 @@ noend:
 
     Private Sub StopButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles StopButton.Click
         EVENT_CHK = Stop_Chk()
-        gsbLogOutput("処理", "[中　止]　　　　　", "ボタンが押されました。", " Date " + Format(Now, "yyyyMMddHHmmss").ToString, "処理リスト", 1)
+        gsbLogOutput("処理", "[中　止]　　　　　", "ボタンが押されました。", " Date " + Format(Now, "yyyyMMddHHmmss"), "処理リスト", 1)
 
     End Sub
 
@@ -2036,7 +2036,7 @@ noend:
             Button_VB(False)
         End If
 
-        gsbLogOutput("処理", "[ブロック削除読込]", "ボタンが押されました。", " Date " + Format(Now, "yyyyMMddHHmmss").ToString, "処理リスト", 1)
+        gsbLogOutput("処理", "[ブロック削除読込]", "ボタンが押されました。", " Date " + Format(Now, "yyyyMMddHHmmss"), "処理リスト", 1)
 
         Fly_Read()
 
@@ -2049,7 +2049,7 @@ noend:
     Private Sub INIButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles INIButton.Click
         Dim WA_S As INI_F
         Dim state As Integer = 0
-        gsbLogOutput("処理", "[INI保守]　　　　", "ボタンが押されました。", " Date " + Format(Now, "yyyyMMddHHmmss").ToString, "処理リスト", 1)
+        gsbLogOutput("処理", "[INI保守]　　　　", "ボタンが押されました。", " Date " + Format(Now, "yyyyMMddHHmmss"), "処理リスト", 1)
         Dim FlyPC As New FlyPC
         FlyPC.ShowDialog(Me)
         state = InI_Get(WA_S)
@@ -2133,7 +2133,7 @@ noend:
                             End If
 
 
-                            gsbLogOutput("処理", "[" + Trim(WF_S.IPNO) + "]", "を解放しました。", " Date " + Format(Now, "yyyyMMddHHmmss").ToString, "処理リスト", 1)
+                            gsbLogOutput("処理", "[" + Trim(WF_S.IPNO) + "]", "を解放しました。", " Date " + Format(Now, "yyyyMMddHHmmss"), "処理リスト", 1)
                             Fly_Clear(WF_S)
 
                             If state = 0 Then
@@ -2181,7 +2181,7 @@ noend:
         If MessageBox.Show(meMSG, "確認", MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button2) = DialogResult.Yes Then
 
 
-            gsbLogOutput("処理", "[自動実行]　　　 ", "ボタンが押されました。", " Date " + Format(Now, "yyyyMMddHHmmss").ToString, "処理リスト", 1)
+            gsbLogOutput("処理", "[自動実行]　　　 ", "ボタンが押されました。", " Date " + Format(Now, "yyyyMMddHHmmss"), "処理リスト", 1)
 
 
             ' The stop flag is cleared only here, before auto mode starts or stops.
@@ -2238,7 +2238,7 @@ noend:
             state = Action_GO(4)
             If state = -999 Then
 
-                gsbLogOutput("自動", "[AUTO_ACT] 　　　", "state " + CStr(state) + " Exit Do", " Date " + Format(Now, "yyyyMMddHHmmss").ToString, "自動リスト", 1)
+                gsbLogOutput("自動", "[AUTO_ACT] 　　　", "state " + CStr(state) + " Exit Do", " Date " + Format(Now, "yyyyMMddHHmmss"), "自動リスト", 1)
                 Exit Do
             End If
             WHTime = 0
@@ -2322,9 +2322,9 @@ noend:
 
             End With
             If EVENT_CHK <> 0 Then
-                gsbLogOutput("処理", "[自動処理]　　　 ", "停止しました。ユーザーによる停止。", " Date " + Format(Now, "yyyyMMddHHmmss").ToString, "処理リスト", 1)
+                gsbLogOutput("処理", "[自動処理]　　　 ", "停止しました。ユーザーによる停止。", " Date " + Format(Now, "yyyyMMddHHmmss"), "処理リスト", 1)
             Else
-                gsbLogOutput("処理", "[自動処理]　　　 ", "停止しました。state =" + CStr(state), " Date " + Format(Now, "yyyyMMddHHmmss").ToString, "処理リスト", 1)
+                gsbLogOutput("処理", "[自動処理]　　　 ", "停止しました。state =" + CStr(state), " Date " + Format(Now, "yyyyMMddHHmmss"), "処理リスト", 1)
             End If
 
             Me.Cursor = Cursors.Default
@@ -2381,7 +2381,7 @@ noend:
                             states = FlyDB01.WAIT_GUPD(WA_S)
 
                         End If
-                        gsbLogOutput("処理", "[解除時間 " + skanma(WA_S.WAITHUN, Thun.MaxLength, 1) + "]", "入力されました。", " Date " + Format(Now, "yyyyMMddHHmmss").ToString, "処理リスト", 1)
+                        gsbLogOutput("処理", "[解除時間 " + skanma(WA_S.WAITHUN, Thun.MaxLength, 1) + "]", "入力されました。", " Date " + Format(Now, "yyyyMMddHHmmss"), "処理リスト", 1)
 
                     End If
                     e.IsInputKey = True
@@ -2436,11 +2436,11 @@ noend:
 
             If .Checked = True Then
 
-                gsbLogOutput("処理", "[解除無し]　　　 ", "を選択しました。", " Date " + Format(Now, "yyyyMMddHHmmss").ToString, "処理リスト", 1)
+                gsbLogOutput("処理", "[解除無し]　　　 ", "を選択しました。", " Date " + Format(Now, "yyyyMMddHHmmss"), "処理リスト", 1)
 
 
             Else
-                gsbLogOutput("処理", "[解除時間]　　　 ", "を選択しました。", " Date " + Format(Now, "yyyyMMddHHmmss").ToString, "処理リスト", 1)
+                gsbLogOutput("処理", "[解除時間]　　　 ", "を選択しました。", " Date " + Format(Now, "yyyyMMddHHmmss"), "処理リスト", 1)
 
             End If
         End With
@@ -2448,7 +2448,7 @@ noend:
     End Sub
 
     Private Sub ManuButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ManuButton.Click
-        gsbLogOutput("処理", "[ヘルプ]　　　  ", "ボタンが押されました。", " Date " + Format(Now, "yyyyMMddHHmmss").ToString, "処理リスト", 1)
+        gsbLogOutput("処理", "[ヘルプ]　　　  ", "ボタンが押されました。", " Date " + Format(Now, "yyyyMMddHHmmss"), "処理リスト", 1)
         HELP_Read(Me)
     End Sub
 
@@ -2456,7 +2456,7 @@ noend:
 
         If VALMEDEX_END = 0 Then
 
-            gsbLogOutput("処理", "[終了]ボタン以外 ", "Disposed 終了。", " Date " + Format(Now, "yyyyMMddHHmmss").ToString, "処理リスト", 1)
+            gsbLogOutput("処理", "[終了]ボタン以外 ", "Disposed 終了。", " Date " + Format(Now, "yyyyMMddHHmmss"), "処理リスト", 1)
         End If
     End Sub
 
@@ -2466,7 +2466,7 @@ noend:
         ' gives up to three entries.
         If VALMEDEX_END = 0 Then
 
-            gsbLogOutput("処理", "[終了]ボタン以外 ", "FormClosing 終了。", " Date " + Format(Now, "yyyyMMddHHmmss").ToString, "処理リスト", 1)
+            gsbLogOutput("処理", "[終了]ボタン以外 ", "FormClosing 終了。", " Date " + Format(Now, "yyyyMMddHHmmss"), "処理リスト", 1)
         End If
     End Sub
 
@@ -2482,7 +2482,7 @@ noend:
         Button_VB(False)
 
         If states = 0 Then
-            gsbLogOutput("処理", "[ログ確認]　　　   ", "ボタンが押されました。", " Date " + Format(Now, "yyyyMMddHHmmss").ToString, "処理リスト", 1)
+            gsbLogOutput("処理", "[ログ確認]　　　   ", "ボタンが押されました。", " Date " + Format(Now, "yyyyMMddHHmmss"), "処理リスト", 1)
             states = File_List()
 
         Else

@@ -238,7 +238,7 @@ Public Class FlyPC
                 If Len(Trim(.Text)) > 0 Then
                     R_C = 0
                     .Text = Moji_Wari(Trim(.Text), 1, .MaxLength, R_C)
-                    gsbLogOutput("処理", "[ログフォルダ]", "入力されました。", " Date " & Format(Now(), "yyyyMMddHHmmss").ToString, "処理リスト", 1)
+                    gsbLogOutput("処理", "[ログフォルダ]", "入力されました。", " Date " & Format(Now(), "yyyyMMddHHmmss"), "処理リスト", 1)
                     If e.KeyData = Keys.Tab Then
                         ' Marking Tab as an input key stops the default tab move, so focus goes to
                         ' OKButton as it does for Enter.
@@ -266,7 +266,7 @@ Public Class FlyPC
         '
         Me.Cursor = Cursors.WaitCursor
         Button_VB(False)
-        gsbLogOutput("処理", "INI保守 [更新]", "ボタンが押されました。", " Date " & Format(Now(), "yyyyMMddHHmmss").ToString, "処理リスト", 1)
+        gsbLogOutput("処理", "INI保守 [更新]", "ボタンが押されました。", " Date " & Format(Now(), "yyyyMMddHHmmss"), "処理リスト", 1)
         '
         '
         If Inp_Chk(DA) <> 0 Then
@@ -301,7 +301,7 @@ Public Class FlyPC
             INI_Clear(GINI_S)
             GINI_S = DA                                             ' ERRでないならコピー
         End If
-        gsbLogOutput("処理", "INI保守 [終了]", "ボタンが押されました。", " Date " & Format(Now(), "yyyyMMddHHmmss").ToString, "処理リスト", 1)
+        gsbLogOutput("処理", "INI保守 [終了]", "ボタンが押されました。", " Date " & Format(Now(), "yyyyMMddHHmmss"), "処理リスト", 1)
         Me.Close()
     End Sub
 
@@ -311,7 +311,7 @@ Public Class FlyPC
         Dim R_C As Integer = -1
 
         Button_VB(False)
-        gsbLogOutput("処理", "[フォルダ選択]", "ボタンが押されました。", " Date " & Format(Now(), "yyyyMMddHHmmss").ToString, "処理リスト", 1)
+        gsbLogOutput("処理", "[フォルダ選択]", "ボタンが押されました。", " Date " & Format(Now(), "yyyyMMddHHmmss"), "処理リスト", 1)
         R_C = Daialog()
 
         '

@@ -502,7 +502,7 @@ Module LibMain
         FilePath = UCase(G_PATH & "\FLY\MYLOG") & "\" & todayFilename & ".Log"
 
         'G_PATHにファイル作成
-        OutLine = Format(Now(), "yyyy/MM/dd HH:mm:ss").ToString() & vbTab & StrAct & vbTab & StrIP
+        OutLine = Format(Now(), "yyyy/MM/dd HH:mm:ss") & vbTab & StrAct & vbTab & StrIP
         ' Fields are tab-separated: time, StrAct, StrIP, StrDay, Syori.
         OutLine = OutLine & vbTab & StrDay & vbTab & Syori & vbNewLine
 
@@ -563,7 +563,7 @@ Module LibMain
             Dim LC_PASTSPAN As System.TimeSpan = New System.TimeSpan(0, Lf_hKbn, Lf_hHM, 0)
             Dim LC_PASTDT As Date = LC_NOW - LC_PASTSPAN
 
-            LC_RET = Format(LC_PASTDT, "yyyyMMddHHmmss").ToString()
+            LC_RET = Format(LC_PASTDT, "yyyyMMddHHmmss")
 
 
         Catch ex As System.Exception
@@ -622,7 +622,7 @@ Module LibMain
         Dim Lyobi As String
 
         ' Returns yyyyMMddHHmmss, one month back with the current time of day.
-        Lyobi = Format(LC_NOW, "yyyyMMddHHmmss").ToString()
+        Lyobi = Format(LC_NOW, "yyyyMMddHHmmss")
         Return (Lyobi)
     End Function
 End Module
