@@ -5,7 +5,7 @@ Module FlyDB01
     ''                 : -1:エラー
     ''                 : 0:正常
     ''========================================================================
-    Public Function DAODB_OPen(ByRef DAODB As dao.Database) As Integer
+    Public Function DAODB_OPen(ByRef DAODB As DAO.Database) As Integer
         ' The caller owns the Database handed back in DAODB and must Close it. On failure DAODB is
         ' left Nothing and a message box is shown.
         Dim GFLNM As String = OGATA_DBName
@@ -148,8 +148,8 @@ Module FlyDB01
         Dim StatusFlg As Integer
         Dim tblName As String = ""
         Dim TYPStr As String = ""
-        Dim WS As dao.Database = Nothing
-        Dim WS1 As dao.Recordset = Nothing
+        Dim WS As DAO.Database = Nothing
+        Dim WS1 As DAO.Recordset = Nothing
         Dim SQL As String = ""
         Dim Opencou As Long = 0
 
@@ -180,7 +180,7 @@ Module FlyDB01
             ' Existence is judged only by whether OpenRecordset throws. Any open error is treated
             ' as "table missing" and leads to CREATE TABLE, which then fails and shows the message
             ' below.
-            WS1 = WS.OpenRecordset(tblName, dao.RecordsetTypeEnum.dbOpenDynaset)
+            WS1 = WS.OpenRecordset(tblName, DAO.RecordsetTypeEnum.dbOpenDynaset)
         Catch ex As Exception
             '    存在しない
             Opencou = 0
@@ -254,8 +254,8 @@ Module FlyDB01
         Dim StatusFlg As Integer
         Dim tblName As String = ""
         Dim TYPStr As String = ""
-        Dim WS As dao.Database = Nothing
-        Dim WS1 As dao.Recordset = Nothing
+        Dim WS As DAO.Database = Nothing
+        Dim WS1 As DAO.Recordset = Nothing
         Dim SQL As String = ""
         Dim Opencou As Long = 0
 
@@ -283,7 +283,7 @@ Module FlyDB01
         '          'テーブルが存在すればオープン
         '
         Try
-            WS1 = WS.OpenRecordset(tblName, dao.RecordsetTypeEnum.dbOpenDynaset)
+            WS1 = WS.OpenRecordset(tblName, DAO.RecordsetTypeEnum.dbOpenDynaset)
         Catch ex As Exception
             '    存在しない
             Opencou = 0
@@ -349,8 +349,8 @@ Module FlyDB01
         Dim StatusFlg As Integer
         Dim tblName As String = ""
         Dim TYPStr As String = ""
-        Dim WS As dao.Database = Nothing
-        Dim WS1 As dao.Recordset = Nothing
+        Dim WS As DAO.Database = Nothing
+        Dim WS1 As DAO.Recordset = Nothing
         Dim SQL As String = ""
         Dim Opencou As Long = 0
 
@@ -378,7 +378,7 @@ Module FlyDB01
         '          'テーブルが存在すればオープン
         '
         Try
-            WS1 = WS.OpenRecordset(tblName, dao.RecordsetTypeEnum.dbOpenDynaset)
+            WS1 = WS.OpenRecordset(tblName, DAO.RecordsetTypeEnum.dbOpenDynaset)
         Catch ex As Exception
             '    存在しない
             Opencou = 0
@@ -1123,8 +1123,8 @@ Module FlyDB01
         Dim StatusFlg As Integer
         Dim tblName As String = ""
         Dim TYPStr As String = ""
-        Dim WS As dao.Database = Nothing
-        Dim WS1 As dao.Recordset = Nothing
+        Dim WS As DAO.Database = Nothing
+        Dim WS1 As DAO.Recordset = Nothing
         Dim SQL As String = ""
         Dim Opencou As Long = 0
 
@@ -1153,7 +1153,7 @@ Module FlyDB01
         '          'テーブルが存在すればオープン
         '
         Try
-            WS1 = WS.OpenRecordset(tblName, dao.RecordsetTypeEnum.dbOpenDynaset)
+            WS1 = WS.OpenRecordset(tblName, DAO.RecordsetTypeEnum.dbOpenDynaset)
         Catch ex As Exception
             '    存在しない
             Opencou = 0

@@ -603,26 +603,26 @@ Module LibMain
         Return wkymd
 
     End Function
-    '日付設定現月
+    '日付設定前月
     Public Function Hizuke_PastM() As String
         Dim LC_T As Date = Now
 
         ' AddMonths keeps the day when it exists and otherwise clamps to the month's last day,
         ' e.g. the 31st becomes the 30th.
-        Dim Lmasu As Integer = LC_T.AddMonths(-1).Month
+        Dim LC_MM As Integer = LC_T.AddMonths(-1).Month
 
         Dim LC_YY As Integer = Val(Format(LC_T.AddMonths(-1), "yyyy"))
-        Dim LC_MM As Integer = Val(Format(LC_T.AddMonths(-1), "dd"))
+        Dim LC_DD As Integer = Val(Format(LC_T.AddMonths(-1), "dd"))
         Dim LC_HH As Integer = Val(Format(LC_T, "HH"))
         Dim LC_MI As Integer = Val(Format(LC_T, "mm"))
         Dim LC_SS As Integer = Val(Format(LC_T, "ss"))
 
-        Dim LC_NOW As New System.DateTime(LC_YY, Lmasu, LC_MM, LC_HH, LC_MI, LC_SS)
+        Dim LC_PASTDT As New System.DateTime(LC_YY, LC_MM, LC_DD, LC_HH, LC_MI, LC_SS)
 
-        Dim Lyobi As String
+        Dim LC_RET As String
 
         ' Returns yyyyMMddHHmmss, one month back with the current time of day.
-        Lyobi = Format(LC_NOW, "yyyyMMddHHmmss")
-        Return (Lyobi)
+        LC_RET = Format(LC_PASTDT, "yyyyMMddHHmmss")
+        Return (LC_RET)
     End Function
 End Module
