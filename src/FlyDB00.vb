@@ -57,7 +57,7 @@ Module FlyDB00
             If RET = 0 Then
                 Myopen = FreeFile()
 
-                FPATH = UCase(G_PATH & "\FLY\DB") & "\" & TxtRDName
+                FPATH = UCase(G_PATH & jetDBDirectry) & "\" & TxtRDName
                 FileOpen(Myopen, FPATH, OpenMode.Random, , , Len(FLYW))
                 FLYW.日付文字 = IIf(Len(Trim(DA.VALMEDEX_DAYTIME)) > 0, Trim(DA.VALMEDEX_DAYTIME), " ")
                 RecV = LOF(Myopen) \ Len(FLYW) + 1
@@ -84,7 +84,7 @@ Module FlyDB00
         ER_String = ""
         Try
             Myopen = FreeFile()
-            FPATH = UCase(G_PATH & "\FLY\DB") & "\" & TxtRDName
+            FPATH = UCase(G_PATH & jetDBDirectry) & "\" & TxtRDName
             FileOpen(Myopen, FPATH, OpenMode.Random, , , Len(FLYW))
             GenSu = LOF(Myopen) \ Len(FLYW)
             For wno = 1 To GenSu

@@ -31,7 +31,7 @@ Public Class FlyMenu
         Dim states As Integer = 0
         FolderName = ""
 
-        FolderName = UCase(G_PATH + "\FLY\MYLOG")
+        FolderName = UCase(G_PATH + TLOGDirectry)
         Dim di As New System.IO.DirectoryInfo(FolderName)
 
         Dim files As IO.FileInfo() = Nothing
@@ -79,7 +79,7 @@ Public Class FlyMenu
         'カーソルをビジー状態にする
         Me.Cursor = Cursors.WaitCursor
         Button_VB(False)
-        FolderName = UCase(G_PATH + "\FLY\MYLOG")
+        FolderName = UCase(G_PATH + TLOGDirectry)
         Dim allFilePath() As String = System.IO.Directory.GetFiles(FolderName _
         , "*.Log" _
         , System.IO.SearchOption.AllDirectories)
@@ -149,7 +149,7 @@ Public Class FlyMenu
         'カーソルをビジー状態にする
         Me.Cursor = Cursors.WaitCursor
         Button_VB(False)
-        FolderName = UCase(G_PATH + "\FLY\MYLOG")
+        FolderName = UCase(G_PATH + TLOGDirectry)
         Dim allFilePath() As String = System.IO.Directory.GetFiles(FolderName _
         , "*.LOG" _
         , System.IO.SearchOption.AllDirectories)
@@ -680,7 +680,7 @@ Public Class FlyMenu
         Try
             bnum = FreeFile()
 
-            FN = UCase(G_PATH + "\FLY\DB") + "\FLY管理.TXT"
+            FN = UCase(G_PATH + jetDBDirectry) + "\" + TxtRDName
             FileOpen(bnum, FN, OpenMode.Random, , , Len(WA_S))
             ' Integer division counts only whole records. With a 1,050-byte file and 100-byte
             ' records, 10 records are read and the last 50 bytes are ignored. Record numbers start
@@ -940,7 +940,7 @@ Public Class FlyMenu
                 WHTstr = "PASS 処理"
         End Select
         Try
-            Wforuda = UCase(G_PATH + "\FLY\LOG") + "\" + wws
+            Wforuda = UCase(G_PATH + LOGDirectry) + "\" + wws
 
 
             ' Each call overwrites the batch file (append False) with the single command line in
@@ -1310,7 +1310,7 @@ Public Class FlyMenu
         Dim sts As Integer
         sts = 1
 
-        L_FORUDA = G_PATH + "\FLY\LOG"
+        L_FORUDA = G_PATH + LOGDirectry
 
         wffp = UCase(L_FORUDA)
 
@@ -1473,7 +1473,7 @@ Public Class FlyMenu
         Dim wstr As String = ""
         Dim wIP As String = ""
         Dim ldex As Integer = 0
-        L_FORUDA = G_PATH + "\FLY\LOG"
+        L_FORUDA = G_PATH + LOGDirectry
         L_Font = ""
         ' state is always 0 here, so the encoding check always runs. A nonzero result from
         ' TXT_FONTGet is carried out as the return value even though the file is still read.
@@ -2508,7 +2508,7 @@ noend:
         End With
 
 
-        FilePath = UCase(G_PATH + "\FLY\MYLOG") + "\" + L_logn
+        FilePath = UCase(G_PATH + TLOGDirectry) + "\" + L_logn
         Try
             ' The selected name is opened with the program Windows associates with it, from the
             ' top level of MYLOG.

@@ -29,8 +29,8 @@ Module HelpBas
         Dim chk As Integer = 0
         Dim PNM As String = ""
         Dim Fnam As String = "ハエたたき.chm"
-        Dim Dname As String = UCase$(G_PATH & "\FLY\HELP")
-        Dim FullNam As String = UCase$(G_PATH & "\FLY\HELP") & "\" & Fnam
+        Dim Dname As String = UCase$(G_PATH & HelpDirectry)
+        Dim FullNam As String = UCase$(G_PATH & HelpDirectry) & "\" & Fnam
         Dim ErrMsg As String = ""
         If PRO_Chk() <> 0 Then chk = 1
         ' Help is refused while the flag is set or any process named "hh" is running, even one

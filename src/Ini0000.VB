@@ -205,8 +205,8 @@ Module Ini0000
         result = 0
         i = 0
 
-        ADIR = UCase$(G_PATH & "\FLY\LOG")
-        ADRV = ADIR & "\FLY.INI"
+        ADIR = UCase$(G_PATH & LOGDirectry)
+        ADRV = ADIR & "\" & INI_FNAME
         Fyn = Dir$(ADRV, FileAttribute.Directory)
 
 
@@ -253,8 +253,8 @@ skipb:
 
         Result = 0
         Try
-            ADIR = UCase$(G_PATH & "\FLY\LOG")
-            ADRV = ADIR & "\FLY.INI"
+            ADIR = UCase$(G_PATH & LOGDirectry)
+            ADRV = ADIR & "\" & INI_FNAME
 
             FileB = FreeFile()
             FileOpen(FileB, ADRV, OpenMode.Output)

@@ -499,7 +499,7 @@ Module LibMain
         ' 日付ファイル名
         ' 対象ファイル毎でファイル名が異なる。
 
-        FilePath = UCase(G_PATH & "\FLY\MYLOG") & "\" & todayFilename & ".Log"
+        FilePath = UCase(G_PATH & TLOGDirectry) & "\" & todayFilename & ".Log"
 
         'G_PATHにファイル作成
         OutLine = Format(Now(), "yyyy/MM/dd HH:mm:ss") & vbTab & StrAct & vbTab & StrIP
