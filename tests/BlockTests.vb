@@ -1,4 +1,4 @@
-' Jobs 5 to 9: reading the log, blocking once, the block list, releasing by hand and in auto mode.
+' Reading the log, blocking once, the block list, releasing by hand and in auto mode.
 Public Class BlockTests
 
     Private Const Address As String = "192.168.10.23"

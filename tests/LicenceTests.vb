@@ -1,4 +1,4 @@
-' Job 3: the licence key dialog and its trial; no key is made or used.
+' The licence key dialog and its trial; no key is made or used.
 Public Class LicenceTests
 
     Private Shared Function Registered(ByVal name As String) As String

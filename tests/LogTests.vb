@@ -1,4 +1,4 @@
-' Jobs 11, 12 and 14: the program's own logs, the operation manual, the processing log lines.
+' The program's own logs, the operation manual, the processing log lines.
 Public Class LogTests
 
     Private Shared Function Viewer(ByVal name As String) As Process

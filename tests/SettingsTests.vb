@@ -1,4 +1,4 @@
-' Jobs 4 and 10: the INI dialog and the release-wait setting.
+' The INI dialog and the release-wait setting.
 Public Class SettingsTests
 
     <Fact>

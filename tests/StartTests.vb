@@ -1,4 +1,4 @@
-' Jobs 1, 2 and 13: one copy only, the first run's set-up, the end.
+' One copy only, the first run's set-up, the end.
 Public Class StartTests
 
     <Fact>
