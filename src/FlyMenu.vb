@@ -1052,9 +1052,6 @@ Public Class FlyMenu
                             states = 99
                         End If
                     End If
-                    If states = 99 Then
-                    Else
-                    End If
                 Case 2
                     WhIP = 0
                     LABELCOL(LBL2, 1)
@@ -1082,10 +1079,6 @@ Public Class FlyMenu
                             errorMSG = "同一IP " + RA_S.VALMEDEX_IPNO
                             states = 99
 
-                            If WF_S.GCOUNT > 5 Then
-
-                            Else
-                            End If
                         End If
                     End If
 
@@ -1650,8 +1643,6 @@ Public Class FlyMenu
                 Loop
             End If
             WfrontChk = 1
-            If messageStr = Nothing Then
-            End If
 
             messageSplit = Split(messageStr, W分R)
 
@@ -1670,8 +1661,6 @@ Public Class FlyMenu
                 wstr = wstr + messageSplit(wxcnt)
 
                 Wmessage = messageSplit(wxcnt)
-                If DWQ_Chk(Wmessage) <> 0 Then
-                End If
                 Select Case wlcount
                     Case 0
                         ' Rows whose column count differs from the first line are counted in WdxC.
@@ -1685,13 +1674,7 @@ Public Class FlyMenu
                     Case 3
 
                     Case 4
-                        If IsNumeric(Trim(Wmessage)) Then
-
-                        End If
                     Case 5
-                        If Len(Trim(Wmessage)) > 0 Then
-
-                        End If
                 End Select
                 If state <> 0 Then
 
@@ -2225,9 +2208,6 @@ noend:
             Me.WindowState = FormWindowState.Minimized
         End If
 
-        If Me.WindowState = FormWindowState.Normal Then
-
-        End If
 
         Do
 

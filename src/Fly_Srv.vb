@@ -213,11 +213,6 @@ Module Fly_Srv
                 End Select
             End If
             If KenFlg = 0 Or RET <> 0 Then
-                Select Case i
-                    Case 0
-                    Case 1
-                    Case Else
-                End Select
                 If RET <> 0 Then Exit For
             Else
                 Exit For
