@@ -243,7 +243,7 @@ skipb:
 
         Dim ADRV As String = ""
         Dim ADIR As String = ""
-        Dim FileB As String = ""
+        Dim FileB As Integer = 0
         Dim AC As String = ""
         Dim AppN As String = ""
         Dim KeyN As String = ""
@@ -284,7 +284,6 @@ skipb:
 
             FileClose(FileB)
 
-            ADRV = ADRV
             ' ####################################################
             '   ブロック指定ツート
             ' ####################################################
