@@ -15,7 +15,7 @@ Public Class FlyMenu
     Dim EVENT_CHK As Integer = 0                    'ボタン押下 停止 Flag
     Dim L_FORUDA As String
     Dim L_NAme As String
-    Dim L_Font As String
+    Dim L_EncName As String
     Dim MFolda As String
     Dim Mstate As Integer = 0
     'パネル移動座標
@@ -1293,7 +1293,7 @@ Public Class FlyMenu
             End If
         End With
     End Sub
-    Private Function TXT_FONTGet() As Integer
+    Private Function TXT_EncodingGet() As Integer
 
         Dim wffp As String = ""
 
@@ -1316,9 +1316,9 @@ Public Class FlyMenu
         wfl.Dispose()
 
 
-        L_Font = ""
-        enc = GetCode(datas, L_Font)
-        If Len(Trim(L_Font)) > 0 Then
+        L_EncName = ""
+        enc = GetCode(datas, L_EncName)
+        If Len(Trim(L_EncName)) > 0 Then
             ' L_enc only changes when GetCode reports an encoding name. Otherwise the previous
             ' encoding is kept.
             L_enc = enc
@@ -1444,12 +1444,12 @@ Public Class FlyMenu
         Dim state As Integer = 0
         Dim WFname As String = G_PATH + "\FLY\LOG\ERRORLOG"
 
-        L_Font = ""
-        state = TXT_FONTGet()
+        L_EncName = ""
+        state = TXT_EncodingGet()
 
         ' Shows the last 6 lines of the ERRORLOG copy. The result of the encoding check is not
         ' used.
-        w続き = Tail(WFname, 6, L_Font)
+        w続き = Tail(WFname, 6, L_EncName)
         MessageBox.Show(w続き)
 
     End Function
@@ -1467,16 +1467,16 @@ Public Class FlyMenu
         Dim wIP As String = ""
         Dim ldex As Integer = 0
         L_FORUDA = G_PATH + LOGDirectry
-        L_Font = ""
+        L_EncName = ""
         ' state is always 0 here, so the encoding check always runs. A nonzero result from
-        ' TXT_FONTGet is carried out as the return value even though the file is still read.
+        ' TXT_EncodingGet is carried out as the return value even though the file is still read.
         If state = 0 Then
-            state = TXT_FONTGet()
+            state = TXT_EncodingGet()
         End If
         Wforuda = UCase(L_FORUDA)
         ' A detected name containing "EUC" is read as code page 932. Any other name uses L_enc,
         ' which stays at its previous value (932 at start) when detection found nothing.
-        If InStr(1, Trim(L_Font), "EUC") = 0 Then
+        If InStr(1, Trim(L_EncName), "EUC") = 0 Then
             sch = New StreamReader(Wforuda + "\" + ChkSTR, L_enc)
         Else
 
@@ -1598,14 +1598,14 @@ Public Class FlyMenu
         Dim W分R As String = vbTab
         Dim sch As IO.StreamReader
 
-        L_Font = ""
+        L_EncName = ""
         If state = 0 Then
-            state = TXT_FONTGet()
+            state = TXT_EncodingGet()
         End If
         grecno = 1
         Wforuda = UCase(L_FORUDA)
         ChkSTR = L_NAme
-        If InStr(1, Trim(L_Font), "EUC") = 0 Then
+        If InStr(1, Trim(L_EncName), "EUC") = 0 Then
             sch = New StreamReader(Wforuda + "\" + ChkSTR, L_enc)
         Else
 

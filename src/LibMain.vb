@@ -30,7 +30,7 @@ Module LibMain
     ''' than the working directory.
     ''' </summary>
     Public G_PATH As String = GetAppPath()
-    Public Function GetCode(ByVal bytes() As Byte, ByRef FontName As String) As Encoding
+    Public Function GetCode(ByVal bytes() As Byte, ByRef EncodingName As String) As Encoding
         Dim i As Integer = bytes.Length
         Dim b1 As Byte
         Dim b2 As Byte
@@ -38,7 +38,7 @@ Module LibMain
         Dim b4 As Byte
         Dim j As Integer
 
-        FontName = ""
+        EncodingName = ""
         '最初にUnicodeかどうか調べる
         Dim isUnicode As Boolean = False
         For j = 0 To bytes.Length - 1
@@ -52,7 +52,7 @@ Module LibMain
                 ' other flagged byte leaves the data undecided, and Nothing is returned.
                 If b1 = &H0 AndAlso j < i - 1 AndAlso bytes(j + 1) <= &H7F Then
                     'UnicodeBigEndian
-                    FontName = "Unicode"
+                    EncodingName = "Unicode"
                     Return System.Text.Encoding.Unicode
                 End If
             End If
@@ -72,7 +72,7 @@ Module LibMain
         Next
         ' An empty array also ends here, since no byte clears the flag.
         If isAscii Then
-            FontName = "ASCII"
+            EncodingName = "ASCII"
             Return System.Text.Encoding.ASCII
         End If
         ' The loop stops three bytes early so b3 is always in range. b4 and bytes(j + 5) are read
@@ -86,32 +86,32 @@ Module LibMain
                 If b2 = &H24 AndAlso b3 = &H40 Then
                     'JIS_0208 1978
                     'JIS_0208 1983
-                    FontName = "JIS_0208"
+                    EncodingName = "JIS_0208"
                     ' Code page 50220 is ISO-2022-JP. Every escape sequence below returns it, and
-                    ' only FontName differs.
+                    ' only EncodingName differs.
                     Return System.Text.Encoding.GetEncoding(50220)
                 ElseIf b2 = &H24 AndAlso b3 = &H42 Then
                     'JIS_ASC
                     'JIS_0212
-                    FontName = "JIS_0208"
+                    EncodingName = "JIS_0208"
                     Return System.Text.Encoding.GetEncoding(50220)
                 ElseIf b2 = &H28 AndAlso (b3 = &H42 OrElse b3 = &H4A) Then
-                    FontName = "JIS_ASC"
+                    EncodingName = "JIS_ASC"
                     Return System.Text.Encoding.GetEncoding(50220)
                 ElseIf b2 = &H28 AndAlso b3 = &H49 Then
-                    FontName = "JIS_KANA"
+                    EncodingName = "JIS_KANA"
                     Return System.Text.Encoding.GetEncoding(50220)
                 End If
                 If j < i - 3 Then
                     b4 = bytes(j + 3)
                     If b2 = &H24 AndAlso b3 = &H28 AndAlso b4 = &H44 Then
                         'JIS_0212
-                        FontName = "JIS_0212"
+                        EncodingName = "JIS_0212"
                         Return System.Text.Encoding.GetEncoding(50220)
                     End If
                     If j < i - 5 AndAlso b2 = &H26 AndAlso b3 = &H40 AndAlso b4 = &H1B AndAlso bytes(j + 4) = &H24 AndAlso bytes(j + 5) = &H42 Then
                         '復帰
-                        FontName = "JIS_0208"
+                        EncodingName = "JIS_0208"
                         Return System.Text.Encoding.GetEncoding(50220)
                     End If
                 End If
@@ -175,13 +175,13 @@ Module LibMain
         Debug.WriteLine(String.Format("sjis = {0}, euc = {1}, utf8 = {2}", sjis, euc, utf8))
         '調べた結果がもっとも大きいものとする
         If euc > sjis AndAlso euc > utf8 Then
-            FontName = "EUC"
+            EncodingName = "EUC"
             Return System.Text.Encoding.GetEncoding(51932)
         ElseIf sjis > euc AndAlso sjis > utf8 Then
-            FontName = "SJIS"
+            EncodingName = "SJIS"
             Return System.Text.Encoding.GetEncoding(932)
         ElseIf utf8 > euc AndAlso utf8 > sjis Then
-            FontName = "UTF8"
+            EncodingName = "UTF8"
             Return System.Text.Encoding.UTF8
         End If
 
