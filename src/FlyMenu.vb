@@ -338,11 +338,6 @@ Public Class FlyMenu
         LBVer.Text = "Ver " + Microsoft.VisualBasic.Left(version.ToString, 8)
     End Sub
     Private Sub Grid_ADD(ByVal DA As FLY_F)
-
-
-
-
-
         With meidat
             .Rows.Add( _
             Trim(DA.日付文字), _
