@@ -52,6 +52,7 @@ Public Class FlyMenu
         Dim WA_S As INI_F
         Dim WW_S As New FlyPC
         WW_S.ShowDialog(Me)
+        WW_S.Dispose()
         INI_Clear(WA_S)
         Dim state As Integer = InI_Get(WA_S)
         ' 99 means the INI still cannot be read. Only End stays usable, and GINI_S keeps its old
@@ -1829,6 +1830,7 @@ noend:
                 If WORDS = 1 Then
                     Dim FlyPC As New FlyPC
                     FlyPC.ShowDialog(Me)
+                    FlyPC.Dispose()
                     INI_Clear(AGINI_S)
                     Mstate = InI_Get(AGINI_S)
                     If Mstate = 0 Then
@@ -1846,6 +1848,7 @@ noend:
                 VALMEDEX_KEY = 0
                 Dim WformKey As New FormKey
                 WformKey.ShowDialog(Me)
+                WformKey.Dispose()
 
                 If VALMEDEX_KEY = 1 Then
                     Application.Exit()
@@ -1891,6 +1894,7 @@ noend:
                         MessageBox.Show("ご使用ありがとうございました。" + vbLf + vbLf + "[試用限度日] " + Format(WDay, "yyyy年MM月dd日") + vbLf + "[本日の日付] " + Format(Now, "yyyy年MM月dd日") + vbLf + vbLf + "期限切れとなりました。", "メッセージ")
                         Dim WformKey As New FormKey
                         WformKey.ShowDialog(Me)
+                        WformKey.Dispose()
                         If VALMEDEX_KEY = 1 Then
                             Application.Exit()
                             Exit Sub
@@ -2030,6 +2034,7 @@ noend:
         gsbLogOutput("処理", "[INI保守]　　　　", "ボタンが押されました。", " Date " + Format(Now, "yyyyMMddHHmmss"), "処理リスト", 1)
         Dim FlyPC As New FlyPC
         FlyPC.ShowDialog(Me)
+        FlyPC.Dispose()
         state = InI_Get(WA_S)
 
         If state = 0 Then
@@ -2377,6 +2382,7 @@ noend:
         Dim WKEY2 As New FormKey
         VALMEDEX_KEY = 0
         WKEY2.ShowDialog(Me)
+        WKEY2.Dispose()
         If VALMEDEX_KEY = 1 Then
             Application.Exit()
             Exit Sub

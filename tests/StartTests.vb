@@ -8,12 +8,7 @@ Public Class StartTests
         Try
             Threading.Thread.Sleep(1000)
             second = Program()
-            Dim box As String = Nothing
-            Assert.True(Threading.SpinWait.SpinUntil(Function()
-                                                         box = Window("エラー")
-                                                         Return box IsNot Nothing
-                                                     End Function, 20000))
-            Process.Start("xdotool", "key --window " & box & " Return").WaitForExit()
+            Process.Start("xdotool", "key --window " & Shown("エラー")(0) & " Return").WaitForExit()
             Assert.True(second.WaitForExit(10000))
             Assert.False(first.HasExited)
         Finally
@@ -55,6 +50,24 @@ Public Class StartTests
                 Assert.Contains("[終　了]　　　 　" & vbTab & "ボタンが押されました。", MyLog("処理"))
                 Assert.Equal(others, MyLog("処理").Split({"ボタン以外"}, StringSplitOptions.None).Length)
             End Sub)
+        ' Once the licence dialog was shown and closed, 終了 still ends the program with status 0.
+        Microsoft.Win32.Registry.CurrentUser.DeleteSubKeyTree("Software\WinFLY")
+        Dim started As Process = Program()
+        Try
+            Using key As New FormKey, menu As New FlyMenu
+                Click("ライセンスキー", key, key.TstButton)
+                ' The trial question's default is No; Tab moves to Yes.
+                Dim question As String = Shown("確認")(0)
+                Process.Start("xdotool", "key --window " & question & " Tab").WaitForExit()
+                Process.Start("xdotool", "key --window " & question & " Return").WaitForExit()
+                Assert.True(Threading.SpinWait.SpinUntil(Function() Window("ライセンスキー") Is Nothing, 20000))
+                Click("[●はえタタキ●]", menu, menu.Endbutton)
+            End Using
+            Assert.True(started.WaitForExit(20000))
+            Assert.Equal(0, started.ExitCode)
+        Finally
+            If Not started.HasExited Then started.Kill()
+        End Try
     End Sub
 
     ' The program as the README's start command starts it, from this folder.
@@ -62,11 +75,34 @@ Public Class StartTests
         Return Process.Start(New ProcessStartInfo(Root & "/FlySwatter", "FlySwatter.exe") With {.WorkingDirectory = Root, .UseShellExecute = False})
     End Function
 
-    ' The id of a top window with this title, or Nothing.
-    Private Function Window(ByVal title As String) As String
+    ' The id and place (WxH+X+Y) of a top window with this title, or Nothing.
+    Private Function Window(ByVal title As String) As String()
         Dim tree As Process = Process.Start(New ProcessStartInfo("xwininfo", "-root -tree") With {.UseShellExecute = False, .RedirectStandardOutput = True})
         Dim line As String = tree.StandardOutput.ReadToEnd().Split({vbLf}, StringSplitOptions.None).FirstOrDefault(Function(l) l.StartsWith("     0x") AndAlso l.Contains("""" & title & """"))
         tree.WaitForExit()
-        Return If(line Is Nothing, Nothing, line.Trim().Split(" "c)(0))
+        If line Is Nothing Then Return Nothing
+        Dim parts() As String = line.Split({" "c}, StringSplitOptions.RemoveEmptyEntries)
+        Return {parts(0), parts(parts.Length - 2)}
     End Function
+
+    ' The window with this title, once it is shown.
+    Private Function Shown(ByVal title As String) As String()
+        Dim found() As String = Nothing
+        Assert.True(Threading.SpinWait.SpinUntil(Function()
+                                                     found = Window(title)
+                                                     Return found IsNot Nothing
+                                                 End Function, 20000), title)
+        Threading.Thread.Sleep(1000)
+        Return found
+    End Function
+
+    ' Clicks a control of the window with this title, at its place in the form's design scaled to
+    ' the window as shown.
+    Private Sub Click(ByVal title As String, ByVal design As Form, ByVal c As Control)
+        Dim found() As String = Shown(title)
+        Dim size() As String = found(1).Split("x"c, "+"c)
+        Dim x As Integer = (c.Left + c.Width \ 2) * CInt(size(0)) \ design.ClientSize.Width
+        Dim y As Integer = (c.Top + c.Height \ 2) * CInt(size(1)) \ design.ClientSize.Height
+        Process.Start("xdotool", "mousemove --window " & found(0) & " " & x & " " & y & " click 1").WaitForExit()
+    End Sub
 End Class
