@@ -1851,7 +1851,7 @@ noend:
                 WformKey.Dispose()
 
                 If VALMEDEX_KEY = 1 Then
-                    Application.Exit()
+                    Me.Close()
                     Exit Sub
                 ElseIf VALMEDEX_KEY = 999 Then
                     MsgBox("有難うございます。" + vbLf + "ライセンスキー入力を確認したしました。", MsgBoxStyle.Exclamation, "メッセージ")
@@ -1896,7 +1896,7 @@ noend:
                         WformKey.ShowDialog(Me)
                         WformKey.Dispose()
                         If VALMEDEX_KEY = 1 Then
-                            Application.Exit()
+                            Me.Close()
                             Exit Sub
                         ElseIf VALMEDEX_KEY = 999 Then
                             MsgBox("有難うございます。" + vbLf + "ライセンスキー入力を確認したしました。", MsgBoxStyle.Exclamation, "メッセージ")

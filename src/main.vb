@@ -9,6 +9,7 @@ Module main
         Else
             Dim FM As New FlyMenu
             FM.ShowDialog()
+            FM.Dispose()
 
         End If
 

@@ -69,40 +69,4 @@ Public Class StartTests
             If Not started.HasExited Then started.Kill()
         End Try
     End Sub
-
-    ' The program as the README's start command starts it, from this folder.
-    Private Function Program() As Process
-        Return Process.Start(New ProcessStartInfo(Root & "/FlySwatter", "FlySwatter.exe") With {.WorkingDirectory = Root, .UseShellExecute = False})
-    End Function
-
-    ' The id and place (WxH+X+Y) of a top window with this title, or Nothing.
-    Private Function Window(ByVal title As String) As String()
-        Dim tree As Process = Process.Start(New ProcessStartInfo("xwininfo", "-root -tree") With {.UseShellExecute = False, .RedirectStandardOutput = True})
-        Dim line As String = tree.StandardOutput.ReadToEnd().Split({vbLf}, StringSplitOptions.None).FirstOrDefault(Function(l) l.StartsWith("     0x") AndAlso l.Contains("""" & title & """"))
-        tree.WaitForExit()
-        If line Is Nothing Then Return Nothing
-        Dim parts() As String = line.Split({" "c}, StringSplitOptions.RemoveEmptyEntries)
-        Return {parts(0), parts(parts.Length - 2)}
-    End Function
-
-    ' The window with this title, once it is shown.
-    Private Function Shown(ByVal title As String) As String()
-        Dim found() As String = Nothing
-        Assert.True(Threading.SpinWait.SpinUntil(Function()
-                                                     found = Window(title)
-                                                     Return found IsNot Nothing
-                                                 End Function, 20000), title)
-        Threading.Thread.Sleep(1000)
-        Return found
-    End Function
-
-    ' Clicks a control of the window with this title, at its place in the form's design scaled to
-    ' the window as shown.
-    Private Sub Click(ByVal title As String, ByVal design As Form, ByVal c As Control)
-        Dim found() As String = Shown(title)
-        Dim size() As String = found(1).Split("x"c, "+"c)
-        Dim x As Integer = (c.Left + c.Width \ 2) * CInt(size(0)) \ design.ClientSize.Width
-        Dim y As Integer = (c.Top + c.Height \ 2) * CInt(size(1)) \ design.ClientSize.Height
-        Process.Start("xdotool", "mousemove --window " & found(0) & " " & x & " " & y & " click 1").WaitForExit()
-    End Sub
 End Class
