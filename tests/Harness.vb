@@ -169,6 +169,19 @@ Friend Module Harness
         Return Process.Start(New ProcessStartInfo(Root & "/FlySwatter", "FlySwatter.exe") With {.WorkingDirectory = Root, .UseShellExecute = False})
     End Function
 
+    ' Starts the program as above, drives its windows and checks that it then ends with status 0; a copy
+    ' left running is ended, as every later start would take it for the first copy.
+    Sub EndsWithStatusZero(ByVal drive As Action)
+        Dim started As Process = Program()
+        Try
+            drive()
+            Assert.True(started.WaitForExit(20000))
+            Assert.Equal(0, started.ExitCode)
+        Finally
+            If Not started.HasExited Then started.Kill()
+        End Try
+    End Sub
+
     ' The id and place (WxH+X+Y) of a top window with this title, or Nothing.
     Function Window(ByVal title As String) As String()
         Dim tree As Process = Process.Start(New ProcessStartInfo("xwininfo", "-root -tree") With {.UseShellExecute = False, .RedirectStandardOutput = True})

@@ -47,16 +47,11 @@ Public Class LicenceTests
             End Sub)
         ' Started as the README's start does, 閉じる in the licence dialog ends the program with status 0.
         Microsoft.Win32.Registry.CurrentUser.DeleteSubKeyTree("Software\WinFLY", False)
-        Dim started As Process = Program()
-        Try
-            Using key As New FormKey
-                Click("ライセンスキー", key, key.EndButton)
-            End Using
-            Assert.True(started.WaitForExit(20000))
-            Assert.Equal(0, started.ExitCode)
-        Finally
-            If Not started.HasExited Then started.Kill()
-        End Try
+        EndsWithStatusZero(Sub()
+                               Using key As New FormKey
+                                   Click("ライセンスキー", key, key.EndButton)
+                               End Using
+                           End Sub)
     End Sub
 
     <Fact>

@@ -52,21 +52,16 @@ Public Class StartTests
             End Sub)
         ' Once the licence dialog was shown and closed, 終了 still ends the program with status 0.
         Microsoft.Win32.Registry.CurrentUser.DeleteSubKeyTree("Software\WinFLY")
-        Dim started As Process = Program()
-        Try
-            Using key As New FormKey, menu As New FlyMenu
-                Click("ライセンスキー", key, key.TstButton)
-                ' The trial question's default is No; Tab moves to Yes.
-                Dim question As String = Shown("確認")(0)
-                Process.Start("xdotool", "key --window " & question & " Tab").WaitForExit()
-                Process.Start("xdotool", "key --window " & question & " Return").WaitForExit()
-                Assert.True(Threading.SpinWait.SpinUntil(Function() Window("ライセンスキー") Is Nothing, 20000))
-                Click("[●はえタタキ●]", menu, menu.Endbutton)
-            End Using
-            Assert.True(started.WaitForExit(20000))
-            Assert.Equal(0, started.ExitCode)
-        Finally
-            If Not started.HasExited Then started.Kill()
-        End Try
+        EndsWithStatusZero(Sub()
+                               Using key As New FormKey, menu As New FlyMenu
+                                   Click("ライセンスキー", key, key.TstButton)
+                                   ' The trial question's default is No; Tab moves to Yes.
+                                   Dim question As String = Shown("確認")(0)
+                                   Process.Start("xdotool", "key --window " & question & " Tab").WaitForExit()
+                                   Process.Start("xdotool", "key --window " & question & " Return").WaitForExit()
+                                   Assert.True(Threading.SpinWait.SpinUntil(Function() Window("ライセンスキー") Is Nothing, 20000))
+                                   Click("[●はえタタキ●]", menu, menu.Endbutton)
+                               End Using
+                           End Sub)
     End Sub
 End Class
